@@ -1,6 +1,29 @@
+Partial Public NotInheritable Class ThisAddIn
+    Inherits Microsoft.Office.Tools.Outlook.OutlookAddInBase
+
+    <System.Diagnostics.DebuggerNonUserCodeAttribute()>
+    Public Sub New(ByVal factory As Microsoft.Office.Tools.Outlook.Factory)
+        MyBase.New(factory)
+        Globals.Factory = factory
+    End Sub
+
+    <System.Diagnostics.DebuggerNonUserCodeAttribute()>
+    Protected Overrides Sub Initialize()
+        MyBase.Initialize()
+        Globals.ThisAddIn = Me
+    End Sub
+
+    <System.Diagnostics.DebuggerNonUserCodeAttribute()>
+    Protected Overrides Function CreateRibbonObjects() As Microsoft.Office.Tools.Ribbon.RibbonBase()
+        Return New Microsoft.Office.Tools.Ribbon.RibbonBase() {New Mail2Disk()}
+    End Function
+End Class
+
 <System.Diagnostics.DebuggerNonUserCodeAttribute(),
  System.CodeDom.Compiler.GeneratedCodeAttribute("Microsoft.VisualStudio.Tools.Office.ProgrammingModel.dll", "15.0.0.0")>
 Partial Friend NotInheritable Class Globals
+
+    Private Shared _ThisAddIn As ThisAddIn
 
     Private Shared _factory As Microsoft.Office.Tools.Outlook.Factory
 

@@ -1,0 +1,34 @@
+#!/usr/bin/env bash
+# Sets up and starts the flowwer stand-in (Server.vb) on https port 443 of this machine.
+# Usage: setup.sh INSTANCE TOKEN UPLOAD_FOLDER   (as root: it writes /etc/hosts and binds port 443)
+# Once: a local CA and a certificate for *.flowwer2.de, installed for Mono's HttpListener, and the CA
+# made trusted for Mono (cert-sync --user). Each time: INSTANCE.flowwer2.de mapped to this machine in
+# /etc/hosts, a stand-in started before stopped, the stand-in started with TOKEN and UPLOAD_FOLDER.
+set -euo pipefail
+instanz=$1 token=$2 ablage=$3
+here=$(cd "$(dirname "$0")" && pwd)
+exe=$here/bin/Release/net48/FlowwerServer.exe
+[ -f "$exe" ] || dotnet build "$here/FlowwerServer.vbproj" -c Release -v q -nologo >/dev/null
+listener=$HOME/.config/.mono/httplistener
+mkdir -p "$listener" "$ablage"
+if [ ! -f "$listener/443.pvk" ]; then
+  tmp=$(mktemp -d)
+  openssl req -x509 -newkey rsa:2048 -nodes -days 3650 -subj "/CN=flowwer stand-in CA" \
+    -keyout "$tmp/ca.key" -out "$tmp/ca.crt" 2>/dev/null
+  openssl req -newkey rsa:2048 -nodes -subj "/CN=*.flowwer2.de" -keyout "$tmp/srv.key" -out "$tmp/srv.csr" 2>/dev/null
+  printf 'subjectAltName=DNS:*.flowwer2.de\nextendedKeyUsage=serverAuth\n' > "$tmp/ext"
+  openssl x509 -req -in "$tmp/srv.csr" -CA "$tmp/ca.crt" -CAkey "$tmp/ca.key" -CAcreateserial -days 3650 \
+    -extfile "$tmp/ext" -out "$tmp/srv.crt" 2>/dev/null
+  openssl x509 -in "$tmp/srv.crt" -outform DER -out "$listener/443.cer"
+  openssl rsa -in "$tmp/srv.key" -outform PVK -pvk-none -out "$listener/443.pvk" 2>/dev/null
+  cert-sync --quiet --user "$tmp/ca.crt"
+  rm -rf "$tmp"
+fi
+grep -q "[[:space:]]$instanz\.flowwer2\.de\$" /etc/hosts || echo "127.0.0.1 $instanz.flowwer2.de" >> /etc/hosts
+pidfile=$listener/flowwer-stand-in.pid
+[ -f "$pidfile" ] && kill "$(cat "$pidfile")" 2>/dev/null && sleep 1
+nohup mono "$exe" "$token" "$ablage" > "$ablage/../flowwer-stand-in.log" 2>&1 &
+echo $! > "$pidfile"
+sleep 2
+kill -0 "$(cat "$pidfile")" || { cat "$ablage/../flowwer-stand-in.log"; exit 1; }
+echo "flowwer stand-in: https://$instanz.flowwer2.de/api/Public/documents (token $token), uploads in $ablage/$instanz"
