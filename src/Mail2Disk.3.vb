@@ -181,9 +181,9 @@ Cmd_Ausführen_Click_Alle:
                     End If
                     ' Each attachment COM object is released on every pass, including the ones
                     ' that were skipped.
-                    Marshal.ReleaseComObject(oAttachment)
+                    If Marshal.IsComObject(oAttachment) Then Marshal.ReleaseComObject(oAttachment)
                 Next
-                Marshal.ReleaseComObject(oAT)
+                If Marshal.IsComObject(oAT) Then Marshal.ReleaseComObject(oAT)
                 ' The zip is only built when at least one file was saved. It is named after the
                 ' mail subject.
                 If getSpeichernEmail = True And DATEIEN_ZIPPEN = True Then

@@ -205,10 +205,10 @@ EritemSheitlt:
                         End If
                         ' Drops the COM reference at once instead of waiting for garbage
                         ' collection, so references do not pile up over a large folder.
-                        Marshal.ReleaseComObject(currentAttachment)
+                        If Marshal.IsComObject(currentAttachment) Then Marshal.ReleaseComObject(currentAttachment)
                     Next
 
-                    Marshal.ReleaseComObject(Anlagen)
+                    If Marshal.IsComObject(Anlagen) Then Marshal.ReleaseComObject(Anlagen)
                     ' No zip is created for a mail from which no attachment was saved. The zip is
                     ' named after the mail's subject, not after the attachments.
                     If istMail = True And DATEIEN_ZIPPEN = True Then
@@ -247,11 +247,16 @@ EritemSheitlt:
 
             If NACH_SPEICHERN_EMAIL_VERSCHIEBEN = True And Not fehlerbeimSpeichern Then
                 Try
-                    ' The target folder is looked up by name among the direct subfolders of the
-                    ' default Inbox, not of the folder being processed. A missing name throws and
-                    ' is reported below.
+                    ' The target path is resolved below the default Inbox as in Cmd_Ausführen_Click:
+                    ' element 0 of TiefeDerOrdnerErmitteln stands for the Inbox, each further one is a
+                    ' subfolder. A missing name, no element or more than 6 throw and are reported below.
                     Dim Inbox As Outlook.MAPIFolder = myOutlookApp.Application.Session.GetDefaultFolder(Outlook.OlDefaultFolders.olFolderInbox)
-                    Dim VerschiebungsfolderPfad As Outlook.MAPIFolder = Inbox.Folders(NACH_SPEICHERN_EMAIL_VERSCHIEBEN_NACH)
+                    Dim teile_destfolder As List(Of String) = TiefeDerOrdnerErmitteln(NACH_SPEICHERN_EMAIL_VERSCHIEBEN_NACH)
+                    If teile_destfolder.Count = 0 Or teile_destfolder.Count > 6 Then Throw New IO.DirectoryNotFoundException(NACH_SPEICHERN_EMAIL_VERSCHIEBEN_NACH)
+                    Dim VerschiebungsfolderPfad As Outlook.MAPIFolder = Inbox
+                    For Each Ordner In teile_destfolder.Skip(1)
+                        VerschiebungsfolderPfad = VerschiebungsfolderPfad.Folders(Ordner)
+                    Next
                     currentmail.Move(VerschiebungsfolderPfad)
 
                 Catch

@@ -226,7 +226,7 @@ Partial Public Class Mail2Disk
                     Next
                     ' This releases the Attachments COM reference taken above once all attachments
                     ' have been handled.
-                    Runtime.InteropServices.Marshal.ReleaseComObject(Anhaenge_GesamtAnzahl)
+                    If Runtime.InteropServices.Marshal.IsComObject(Anhaenge_GesamtAnzahl) Then Runtime.InteropServices.Marshal.ReleaseComObject(Anhaenge_GesamtAnzahl)
                     If NACH_SPEICHERN_EMAIL_VERSCHIEBEN = True And EX_NACH_SPEICHERN_EMAIL_VERSCHIEBEN = False Then
                         Try
                             Dim MailFolder As String = NACH_SPEICHERN_EMAIL_VERSCHIEBEN_NACH

@@ -186,7 +186,7 @@ Partial Public Class Mail2Disk
             Next j
 
             ' Release the Attachments object.
-            Marshal.ReleaseComObject(varSourceAttachments)
+            If Marshal.IsComObject(varSourceAttachments) Then Marshal.ReleaseComObject(varSourceAttachments)
 
 
             If Variablen.NACH_SPEICHERN_EMAIL_VERSCHIEBEN And MessageShowen = False Then

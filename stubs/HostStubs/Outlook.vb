@@ -267,13 +267,9 @@ Namespace Microsoft.Office.Interop.Outlook
             End Get
         End Property
 
-        ''' <summary>Writes the mail as .MSG with MsgKit; where MsgKit fails, the message as it is.</summary>
+        ''' <summary>Writes the mail as .MSG (MsgKit's conversion of the .eml).</summary>
         Public Sub SaveAs(path As String, Optional type As Object = Nothing) Implements _MailItem.SaveAs
-            Try
-                MsgKit.Converter.ConvertEmlToMsg(Datei, path)
-            Catch ex As Exception When Not TypeOf ex Is IOException
-                File.Copy(Datei, path, True)
-            End Try
+            MsgKit.Converter.ConvertEmlToMsg(Datei, path)
         End Sub
 
         ''' <summary>Moves the .eml into the folder; this item is then the moved mail.</summary>
