@@ -208,7 +208,7 @@ Partial Public Class Mail2Disk
                                     End If
                                 Else
                                     Windows.Forms.Cursor.Current = Cursors.Default
-                                    MsgBox("Upload wurde mit Fehler beendet" & vbCrLf & "Fehlernummer: " & Convert.ToString(httpResponseMessage.StatusCode), MsgBoxStyle.Information, "Datei Upload nach flowwer2")
+                                    MsgBox("Upload wurde mit Fehler beendet" & vbCrLf & "Fehlernummer: " & httpResponseMessage.StatusCode.ToString(), MsgBoxStyle.Information, "Datei Upload nach flowwer2")
                                     Windows.Forms.Cursor.Current = Cursors.WaitCursor
                                 End If
                             Catch ex As Exception

@@ -166,7 +166,7 @@ Partial Public Class Mail2Disk
                                 If httpResponseMessage.StatusCode = Net.HttpStatusCode.OK Then
                                 Else
                                     Cursor.Current = Cursors.Default
-                                    MsgBox("Upload wurde mit Fehler beendet" & vbNewLine & "Fehlernummer: " & Convert.ToString(httpResponseMessage.StatusCode), vbInformation, "Datei Upload nach flowwer2")
+                                    MsgBox("Upload wurde mit Fehler beendet" & vbNewLine & "Fehlernummer: " & httpResponseMessage.StatusCode.ToString(), vbInformation, "Datei Upload nach flowwer2")
                                     ' Restores the wait cursor after the dialog, because the rest
                                     ' of the run continues.
                                     Cursor.Current = Cursors.WaitCursor

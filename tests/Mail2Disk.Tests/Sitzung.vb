@@ -141,7 +141,8 @@ Friend NotInheritable Class Sitzung
             Dim antwort = _antworten.FirstOrDefault(Function(a) text.Contains(a.Key))
             If antwort.Value IsNot Nothing Then
                 _antworten.Remove(antwort)
-                antwort.Value.Invoke(f)
+                ' Outside the tick, so that the timer answers what the answer itself opens.
+                f.BeginInvoke(antwort.Value, f)
             ElseIf feld IsNot Nothing Then
                 Dim knoepfe = f.GetType().GetField("msgbox_buttons", BindingFlags.NonPublic Or BindingFlags.Instance)
                 f.DialogResult = If(CType(knoepfe.GetValue(f), MessageBoxButtons) = MessageBoxButtons.YesNo, DialogResult.No, DialogResult.OK)
