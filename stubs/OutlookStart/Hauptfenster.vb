@@ -13,7 +13,7 @@ Public Class Hauptfenster
     Inherits Form
 
     Private ReadOnly _explorer As Outlook.Explorer
-    Private ReadOnly _menueband As New TabControl With {.Dock = DockStyle.Top, .Height = 170}
+    Private ReadOnly _menueband As New TabControl With {.Dock = DockStyle.Top, .Height = 190}
     Private ReadOnly _ordner As New TreeView With {.Dock = DockStyle.Left, .Width = 220, .HideSelection = False}
     Private ReadOnly _liste As New ListView With {.Dock = DockStyle.Fill, .View = View.Details, .FullRowSelect = True, .MultiSelect = True, .HideSelection = False}
     Private _zeichnet As Boolean
@@ -64,15 +64,13 @@ Public Class Hauptfenster
                 Dim seite As New TabPage(reiter.Label)
                 Dim leiste As New FlowLayoutPanel With {.Dock = DockStyle.Fill, .WrapContents = False, .AutoScroll = True}
                 For Each gruppe In reiter.Groups.Where(Function(g) g.Visible)
-                    Dim inhalt As New FlowLayoutPanel With {.Dock = DockStyle.Fill, .FlowDirection = FlowDirection.TopDown, .AutoSize = True}
+                    Dim inhalt As New List(Of Control)
                     Steuerelemente(inhalt, gruppe.Items)
                     If gruppe.DialogLauncher IsNot Nothing Then
                         Dim g = gruppe
-                        inhalt.Controls.Add(Knopf("...", True, Sub() g.PerformDialogLauncherClick()))
+                        inhalt.Add(Knopf("...", True, Sub() g.PerformDialogLauncherClick()))
                     End If
-                    Dim kasten As New GroupBox With {.Text = gruppe.Label, .AutoSize = True, .Height = 130}
-                    kasten.Controls.Add(inhalt)
-                    leiste.Controls.Add(kasten)
+                    leiste.Controls.Add(Gruppenkasten(gruppe.Label, inhalt))
                 Next
                 seite.Controls.Add(leiste)
                 _menueband.TabPages.Add(seite)
@@ -81,16 +79,36 @@ Public Class Hauptfenster
         Next
     End Sub
 
-    Private Sub Steuerelemente(inhalt As Control, elemente As IEnumerable(Of RibbonControl))
+    ''' <summary>A group: its controls in columns of up to four rows.</summary>
+    Private Function Gruppenkasten(text As String, inhalt As List(Of Control)) As GroupBox
+        Dim kasten As New GroupBox With {.Text = text}
+        Dim x = 6, y = 18, breite = 0
+        For Each c In inhalt
+            c.Size = c.PreferredSize
+            If y + c.Height > 140 Then
+                x += breite + 6
+                y = 18
+                breite = 0
+            End If
+            c.Location = New Point(x, y)
+            kasten.Controls.Add(c)
+            y += c.Height + 2
+            breite = Math.Max(breite, c.Width)
+        Next
+        kasten.Size = New Size(x + breite + 6, 145)
+        Return kasten
+    End Function
+
+    Private Sub Steuerelemente(inhalt As List(Of Control), elemente As IEnumerable(Of RibbonControl))
         For Each element In elemente.Where(Function(x) x.Visible)
             If TypeOf element Is RibbonButton Then
                 Dim b = DirectCast(element, RibbonButton)
-                inhalt.Controls.Add(Knopf(b.Label.Trim(), b.Enabled, AddressOf b.PerformClick))
+                inhalt.Add(Knopf(b.Label.Trim(), b.Enabled, AddressOf b.PerformClick))
             ElseIf TypeOf element Is RibbonCheckBox Then
                 Dim c = DirectCast(element, RibbonCheckBox)
                 Dim box As New CheckBox With {.Text = c.Label, .Checked = c.Checked, .AutoCheck = False, .AutoSize = True, .Enabled = c.Enabled}
                 AddHandler box.Click, Sub() BeginInvoke(New Action(Sub() Klicken(AddressOf c.PerformClick)))
-                inhalt.Controls.Add(box)
+                inhalt.Add(box)
             ElseIf TypeOf element Is RibbonBox Then
                 Steuerelemente(inhalt, DirectCast(element, RibbonBox).Items)
             End If
