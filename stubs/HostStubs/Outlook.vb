@@ -161,9 +161,6 @@ Namespace Microsoft.Office.Interop.Outlook
         Private ReadOnly _auswahl As New List(Of MailItem)
         Private _ordner As MAPIFolder
 
-        ''' <summary>Raised when the add-in changes the selection, so that the window shows it.</summary>
-        Public Event SelectionChange()
-
         ''' <summary>The open folder; opening one clears the selection.</summary>
         Public Property CurrentFolder As MAPIFolder
             Get
@@ -184,7 +181,6 @@ Namespace Microsoft.Office.Interop.Outlook
         Public Sub SelectAllItems() Implements _Explorer.SelectAllItems
             _auswahl.Clear()
             _auswahl.AddRange(_ordner.Items)
-            RaiseEvent SelectionChange()
         End Sub
 
         Public Sub ClearSelection()

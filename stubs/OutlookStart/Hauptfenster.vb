@@ -35,7 +35,6 @@ Public Class Hauptfenster
 
         Outlook.Application.Open(postfach)
         _explorer = New Outlook.Application().ActiveExplorer()
-        AddHandler _explorer.SelectionChange, AddressOf MailsZeigen
         AddIn = DirectCast(Activator.CreateInstance(Type.GetType(addInTyp, True), New Factory()), OutlookAddInBase)
         AddIn.RunStartup()
         For Each ribbon In AddIn.Ribbons
