@@ -12,7 +12,7 @@ mkdir -p "$work/home" && ln -s "$HOME/.config" "$work/home/.config"
 HOME=$work/home MONO_IOMAP=all dotnet test tests/Mail2Disk.Tests -c Release --no-build \
   --logger "trx;LogFileName=$work/ergebnis.trx"
 kill "$(cat "$HOME/.config/.mono/httplistener/flowwer-stand-in.pid")" ${xvfb_pid:-} 2>/dev/null
-passed=$(grep -o 'outcome="Passed"' "$work/ergebnis.trx" 2>/dev/null | wc -l)
-failed=$(grep -o 'outcome="Failed"' "$work/ergebnis.trx" 2>/dev/null | wc -l)
+passed=$(grep -o '<UnitTestResult [^>]*outcome="Passed"' "$work/ergebnis.trx" 2>/dev/null | wc -l)
+failed=$(grep -o '<UnitTestResult [^>]*outcome="Failed"' "$work/ergebnis.trx" 2>/dev/null | wc -l)
 echo "$passed passed, $failed failed"
 [ "$failed" -eq 0 ] && [ "$passed" -gt 0 ]

@@ -1,9 +1,10 @@
 #!/usr/bin/env bash
 # Sets up and starts the flowwer stand-in (Server.vb) on https port 443 of this machine.
 # Usage: setup.sh INSTANCE TOKEN UPLOAD_FOLDER   (as root: it writes /etc/hosts and binds port 443)
-# Once: a local CA and a certificate for *.flowwer2.de, installed for Mono's HttpListener, and the CA
-# made trusted for Mono (cert-sync --user). Each time: INSTANCE.flowwer2.de mapped to this machine in
-# /etc/hosts, a stand-in started before stopped, the stand-in started with TOKEN and UPLOAD_FOLDER.
+# Once, and again for a key that Mono can't serve: a local CA and a certificate for *.flowwer2.de,
+# installed for Mono's HttpListener, and the CA made trusted for Mono (cert-sync --user).
+# Each time: INSTANCE.flowwer2.de mapped to this machine in /etc/hosts, a stand-in started before
+# stopped, the stand-in started with TOKEN and UPLOAD_FOLDER.
 set -euo pipefail
 instanz=$1 token=$2 ablage=$3
 here=$(cd "$(dirname "$0")" && pwd)
@@ -11,11 +12,20 @@ exe=$here/bin/Release/net48/FlowwerServer.exe
 [ -f "$exe" ] || dotnet build "$here/FlowwerServer.vbproj" -c Release -v q -nologo >/dev/null
 listener=$HOME/.config/.mono/httplistener
 mkdir -p "$listener" "$ablage"
-if [ ! -f "$listener/443.pvk" ]; then
+# Mono's HttpListener (btls) resets every connection for a key of which openssl shows a component
+# shorter than usual: a private exponent under the modulus's length, or an exponent1, exponent2 or
+# coefficient under half of it. Such a key is made anew, one that an earlier run left included.
+kurz() {
+  openssl rsa -in "$1" -noout -text 2>/dev/null | awk '/^[a-zA-Z]/ { feld = $1; next }
+    { n[feld] += gsub(/[0-9a-f][0-9a-f]/, "") }
+    END { m = n["modulus:"] - 1; exit !(n["privateExponent:"] < m || n["exponent1:"] < m / 2 || n["exponent2:"] < m / 2 || n["coefficient:"] < m / 2) }'
+}
+if [ ! -f "$listener/443.pvk" ] || kurz "$listener/443.pvk"; then
   tmp=$(mktemp -d)
   openssl req -x509 -newkey rsa:2048 -nodes -days 3650 -subj "/CN=flowwer stand-in CA" \
     -keyout "$tmp/ca.key" -out "$tmp/ca.crt" 2>/dev/null
-  openssl req -newkey rsa:2048 -nodes -subj "/CN=*.flowwer2.de" -keyout "$tmp/srv.key" -out "$tmp/srv.csr" 2>/dev/null
+  while openssl req -newkey rsa:2048 -nodes -subj "/CN=*.flowwer2.de" -keyout "$tmp/srv.key" -out "$tmp/srv.csr" 2>/dev/null &&
+    kurz "$tmp/srv.key"; do :; done
   printf 'subjectAltName=DNS:*.flowwer2.de\nextendedKeyUsage=serverAuth\n' > "$tmp/ext"
   openssl x509 -req -in "$tmp/srv.csr" -CA "$tmp/ca.crt" -CAkey "$tmp/ca.key" -CAcreateserial -days 3650 \
     -extfile "$tmp/ext" -out "$tmp/srv.crt" 2>/dev/null
