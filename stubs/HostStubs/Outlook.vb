@@ -263,8 +263,9 @@ Namespace Microsoft.Office.Interop.Outlook
             End Get
         End Property
 
-        ''' <summary>Writes the mail as .MSG (MsgKit's conversion of the .eml).</summary>
+        ''' <summary>Writes the mail as .MSG (MsgKit's conversion of the .eml), replacing a file that is there.</summary>
         Public Sub SaveAs(path As String, Optional type As Object = Nothing) Implements _MailItem.SaveAs
+            File.Delete(path)
             MsgKit.Converter.ConvertEmlToMsg(Datei, path)
         End Sub
 

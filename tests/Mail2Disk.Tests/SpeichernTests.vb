@@ -34,7 +34,10 @@ Public Class EMailSpeichernTests
                 s.Mail("Angebot 12", "angebot.pdf")
                 s.Starten()
                 s.Klick(s.Ribbon.cmd_Ausführen)
+                s.Klick(s.Ribbon.cmd_Ausführen)
                 Assert.Equal({"Angebot 12.MSG"}, s.Dateien())
+                Assert.Equal(2, s.Meldungen.Where(Function(m) m.Contains("wurden erfolgreich im .MSG Format")).Count())
+                Assert.DoesNotContain(s.Meldungen, Function(m) m.Contains("Fehler"))
             End Sub)
     End Sub
 
