@@ -1,8 +1,9 @@
 #!/usr/bin/env bash
 # Sets up and starts the flowwer stand-in (Server.vb) on https port 443 of this machine.
 # Usage: setup.sh INSTANCE TOKEN UPLOAD_FOLDER   (as root: it writes /etc/hosts and binds port 443)
-# Once, and again for a key that Mono can't serve: a local CA and a certificate for *.flowwer2.de,
-# installed for Mono's HttpListener, and the CA made trusted for Mono (cert-sync --user).
+# Once, and again for a key that Mono can't serve or a CA that it doesn't trust: a local CA and a
+# certificate for *.flowwer2.de, installed for Mono's HttpListener, and the CA made trusted for Mono
+# (cert-sync --user).
 # Each time: INSTANCE.flowwer2.de mapped to this machine in /etc/hosts, a stand-in started before
 # stopped, the stand-in started with TOKEN and UPLOAD_FOLDER.
 set -euo pipefail
@@ -22,7 +23,8 @@ kurz() {
 }
 if [ ! -f "$listener/443.pvk" ] || kurz "$listener/443.pvk"; then
   tmp=$(mktemp -d)
-  openssl req -x509 -newkey rsa:2048 -nodes -days 3650 -subj "/CN=flowwer stand-in CA" \
+  # A name of its own for each CA: cert-sync drops an earlier one by its name, and the new one with it.
+  openssl req -x509 -newkey rsa:2048 -nodes -days 3650 -subj "/CN=flowwer stand-in CA $(openssl rand -hex 4)" \
     -keyout "$tmp/ca.key" -out "$tmp/ca.crt" 2>/dev/null
   while openssl req -newkey rsa:2048 -nodes -subj "/CN=*.flowwer2.de" -keyout "$tmp/srv.key" -out "$tmp/srv.csr" 2>/dev/null &&
     kurz "$tmp/srv.key"; do :; done
@@ -39,6 +41,18 @@ pidfile=$listener/flowwer-stand-in.pid
 [ -f "$pidfile" ] && kill "$(cat "$pidfile")" 2>/dev/null && sleep 1
 nohup mono "$exe" "$token" "$ablage" > "$ablage/../flowwer-stand-in.log" 2>&1 &
 echo $! > "$pidfile"
-sleep 2
-kill -0 "$(cat "$pidfile")" || { cat "$ablage/../flowwer-stand-in.log"; exit 1; }
+# It is up once a TLS handshake with it yields a certificate that Mono's trust store accepts. If not,
+# key and CA are made anew, five times at most; after that, the handshake's end, the machine's kind
+# and the log are shown.
+for warten in $(seq 1 20); do
+  sleep 1
+  antwort=$(openssl s_client -connect 127.0.0.1:443 -CApath "$HOME/.config/.mono/new-certs/Trust" </dev/null 2>&1 || true)
+  grep -q 'Verify return code: 0 (ok)' <<< "$antwort" && break
+  if ! grep -q CONNECTED <<< "$antwort"; then
+    kill -0 "$(cat "$pidfile")" 2>/dev/null && [ "$warten" -lt 20 ] && continue
+  elif [ "${FLOWWER_NEU:-0}" -lt 5 ]; then
+    rm "$listener/443.pvk"; FLOWWER_NEU=$((${FLOWWER_NEU:-0} + 1)) exec bash "$0" "$@"
+  fi
+  tail -n 5 <<< "$antwort"; uname -m; cat "$ablage/../flowwer-stand-in.log"; exit 1
+done
 echo "flowwer stand-in: https://$instanz.flowwer2.de/api/Public/documents (token $token), uploads in $ablage/$instanz"
