@@ -98,8 +98,13 @@ Partial Public Class Mail2Disk
 
         ' Only the first item of the selection (1-based) is processed. Any further selected items
         ' are left alone.
-        CBItem = oMailItems.Item(1)
+        If oMailItems.Count > 0 Then CBItem = oMailItems.Item(1)
         If TypeOf CBItem Is Outlook._MailItem Then eMlItem = CBItem
+        If eMlItem Is Nothing Then
+            Cursor.Current = Cursors.Default
+            MsgBox("Es wurde keine E-Mail ausgewählt." & vbNewLine & "Bitte wählen Sie zuerst eine E-Mail aus.", MsgBoxStyle.Information, ADDINNAME & " - Keine Auswahl")
+            Exit Sub
+        End If
 
         If GESAMTE_EMAIL_SPEICHERN = True Then
 ' Jump target for the GoTo further down. It is used when nothing was saved and the user agrees to
@@ -184,10 +189,11 @@ Cmd_Ausführen_Click_Alle:
                     If Marshal.IsComObject(oAttachment) Then Marshal.ReleaseComObject(oAttachment)
                 Next
                 If Marshal.IsComObject(oAT) Then Marshal.ReleaseComObject(oAT)
+                If getSpeichernEmail = False And DATEIEN_ZIPPEN = True Then IO.Directory.Delete(pathnichtzippen, True)
                 ' The zip is only built when at least one file was saved. It is named after the
                 ' mail subject.
                 If getSpeichernEmail = True And DATEIEN_ZIPPEN = True Then
-                    IO.Compression.ZipFile.CreateFromDirectory(pathnichtzippen, SPEICHERORT & FixFileNameDoppelt(FixFileName(eMlItem.Subject)) & ".Zip")
+                    IO.Compression.ZipFile.CreateFromDirectory(pathnichtzippen, FixFileNameDoppelt(SPEICHERORT & FixFileName(eMlItem.Subject) & ".Zip"))
                     IO.Directory.Delete(pathnichtzippen, True)
                 End If
 
@@ -202,10 +208,9 @@ Cmd_Ausführen_Click_Alle:
 
         End If
 
-        ' Moving, deleting, the success messages and the offer to save the whole mail all run only
-        ' when MELDUNGENANZEIGEN is True. When it is False, the mail is saved but never moved or
-        ' deleted.
-        If MELDUNGENANZEIGEN = True Then
+        ' Moving and deleting run whenever something was saved. The success messages and the offer
+        ' to save the whole mail run only when MELDUNGENANZEIGEN is True.
+        If MELDUNGENANZEIGEN = True Or getSpeichernEmail = True Then
             If getSpeichernEmail = True Then
                 ' The mail is moved only if no earlier step set return_error, so a mail whose save
                 ' failed stays where it is.
@@ -286,7 +291,8 @@ Cmd_Ausführen_Click_Alle:
 
                 ' The Information/OkCancel result is not evaluated. The button the user clicks has
                 ' no effect.
-                If GESAMTE_EMAIL_SPEICHERN = True Then
+                If MELDUNGENANZEIGEN = False Then
+                ElseIf GESAMTE_EMAIL_SPEICHERN = True Then
                     If DATEIEN_ZIPPEN = True Then
                         If return_error = False Then MsgBox("Ihre E-Mail wurde erfolgreich im .ZIP Format im Verzeichnis" & vbNewLine &
                                                               SPEICHERORT & vbNewLine &
@@ -496,10 +502,10 @@ Cmd_Ausführen_Click_Alle:
             If DOPPELTERDATEINAMEANPASSEN = True Then
                 '2022.01.21
                 alter_filename = pfilename
-                ' Spaces are removed from the whole string that is passed in, folder part
-                ' included. The result can therefore differ from the input even when there is no
-                ' duplicate.
-                pfilename = Replace(pfilename, " ", "")
+                ' Spaces are removed from the file name after the last backslash; the folder part
+                ' stays as it is. The result can therefore differ from the input even when there is
+                ' no duplicate.
+                pfilename = Microsoft.VisualBasic.Left(pfilename, InStrRev(pfilename, "\")) & Replace(Mid(pfilename, InStrRev(pfilename, "\") + 1), " ", "")
                 If Not System.IO.File.Exists(pfilename) Then
                     returnvalue = pfilename
                     Return returnvalue

@@ -92,6 +92,7 @@ Partial Public Class Mail2Disk
         Dim TmpVerzeichnis As String = ""
 
         Dim fehlerbeimSpeichern As Boolean = False
+        Dim fehlerImLauf As Boolean = False
 
 
         Dim mailSelection As Outlook.Selection
@@ -209,6 +210,7 @@ EritemSheitlt:
                     Next
 
                     If Marshal.IsComObject(Anlagen) Then Marshal.ReleaseComObject(Anlagen)
+                    If istMail = False And DATEIEN_ZIPPEN = True Then Directory.Delete(TmpVerzeichnis, True)
                     ' No zip is created for a mail from which no attachment was saved. The zip is
                     ' named after the mail's subject, not after the attachments.
                     If istMail = True And DATEIEN_ZIPPEN = True Then
@@ -245,7 +247,8 @@ EritemSheitlt:
                 End Try
             End If
 
-            If NACH_SPEICHERN_EMAIL_VERSCHIEBEN = True And Not fehlerbeimSpeichern Then
+            ' A mail from which nothing was saved is neither moved nor deleted.
+            If NACH_SPEICHERN_EMAIL_VERSCHIEBEN = True And Not fehlerbeimSpeichern And istMail Then
                 Try
                     ' The target path is resolved below the default Inbox as in Cmd_Ausführen_Click:
                     ' element 0 of TiefeDerOrdnerErmitteln stands for the Inbox, each further one is a
@@ -275,9 +278,9 @@ EritemSheitlt:
                 End Try
 
             End If
-            ' Runs after the move step, and only if neither the save nor the move failed for this
-            ' mail.
-            If NACH_SPEICHERN_EMAIL_LÖSCHEN = True And Not fehlerbeimSpeichern Then
+            ' Runs after the move step, and only if something was saved and neither the save nor
+            ' the move failed for this mail.
+            If NACH_SPEICHERN_EMAIL_LÖSCHEN = True And Not fehlerbeimSpeichern And istMail Then
                 Try
                     currentmail.Delete()
 
@@ -304,7 +307,9 @@ EritemSheitlt:
                 ' at 4.
                 MailAnzahl = countM
             End If
-            ' Reset per item so that one failed mail never blocks moving or deleting the next one.
+            ' Reset per item so that one failed mail never blocks moving or deleting the next one;
+            ' fehlerImLauf keeps the failure for the success message.
+            If fehlerbeimSpeichern Then fehlerImLauf = True
             fehlerbeimSpeichern = False
         Next
 
@@ -312,13 +317,13 @@ EritemSheitlt:
         If MELDUNGENANZEIGEN = True Then
             ' Exactly one success message fits each combination. When move and delete are both on,
             ' none is shown.
-            If fehlerbeimSpeichern = False And NACH_SPEICHERN_EMAIL_VERSCHIEBEN = False And NACH_SPEICHERN_EMAIL_LÖSCHEN = False Then
+            If fehlerImLauf = False And NACH_SPEICHERN_EMAIL_VERSCHIEBEN = False And NACH_SPEICHERN_EMAIL_LÖSCHEN = False Then
                 MsgBox("Es wurden (" & MailAnzahl.ToString & ") E-Mails erfolgreich im Verzeichnis" & vbCrLf & SPEICHERORT & vbCrLf & "gespeichert.", MsgBoxStyle.OkCancel + MsgBoxStyle.Information, ADDINNAME & " - Speichern erfolgreich")
             End If
-            If fehlerbeimSpeichern = False And NACH_SPEICHERN_EMAIL_VERSCHIEBEN = True And NACH_SPEICHERN_EMAIL_LÖSCHEN = False Then
+            If fehlerImLauf = False And NACH_SPEICHERN_EMAIL_VERSCHIEBEN = True And NACH_SPEICHERN_EMAIL_LÖSCHEN = False Then
                 MsgBox("Es wurden (" & MailAnzahl.ToString & ") E-Mails erfolgreich im Verzeichnis" & vbCrLf & SPEICHERORT & vbCrLf & "gespeichert und anschließend in den Ordner " & vbCrLf & NACH_SPEICHERN_EMAIL_VERSCHIEBEN_NACH & vbCrLf & "verschoben.", MsgBoxStyle.OkCancel + MsgBoxStyle.Information, ADDINNAME & " - Speichern erfolgreich")
             End If
-            If fehlerbeimSpeichern = False And NACH_SPEICHERN_EMAIL_VERSCHIEBEN = False And NACH_SPEICHERN_EMAIL_LÖSCHEN = True Then
+            If fehlerImLauf = False And NACH_SPEICHERN_EMAIL_VERSCHIEBEN = False And NACH_SPEICHERN_EMAIL_LÖSCHEN = True Then
                 MsgBox("Es wurden (" & MailAnzahl.ToString & ") E-Mails erfolgreich im Verzeichnis" & vbCrLf & SPEICHERORT & vbCrLf & "gespeichert und anschließend gelöscht.", MsgBoxStyle.OkCancel + MsgBoxStyle.Information, ADDINNAME & " - Speichern erfolgreich")
             End If
             If TRIAL = True Then

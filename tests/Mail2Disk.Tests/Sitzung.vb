@@ -22,7 +22,8 @@ Friend NotInheritable Class Sitzung
     Public Const EINSTELLUNGEN As String = "HKEY_CURRENT_USER\Software\GARVENIA\EMail2Disk\Einstellungen"
 
     Public ReadOnly Wurzel As String = Path.Combine(Path.GetTempPath(), "m2d-" & Guid.NewGuid().ToString("N"))
-    Public ReadOnly Ablage As String = Path.Combine(Wurzel, "Ablage")
+    ''' <summary>The storage folder, with a space in its name as a user's folder may have.</summary>
+    Public ReadOnly Ablage As String = Path.Combine(Wurzel, "Meine Ablage")
     Public ReadOnly Posteingang As String = Path.Combine(Wurzel, "Postfach", "Postfach", "Posteingang")
     Public ReadOnly Meldungen As New List(Of String)
     Public Fenster As Hauptfenster

@@ -42,13 +42,15 @@ Public Class EMailSpeichernTests
     End Sub
 
     <Fact>
-    Public Sub Zippen_legt_die_Anhaenge_in_ein_Zip()
-        MitSitzung({"DateienZippen=1"},
+    Public Sub Zippen_legt_die_Anhaenge_in_ein_Zip_und_ein_zweites_bekommt_einen_neuen_Namen()
+        MitSitzung({"DateienZippen=1", "DoppelterDateinameAnpassen=1"},
             Sub(s)
                 s.Mail("Belege", "a.pdf", "b.pdf")
                 s.Starten()
                 s.Klick(s.Ribbon.cmd_Ausführen)
-                Assert.Equal({"Belege.Zip"}, s.Dateien())
+                s.Klick(s.Ribbon.cmd_Ausführen)
+                Assert.Equal(2, s.Dateien().Length)
+                Assert.Contains("Belege.Zip", s.Dateien())
                 Using zip = ZipFile.OpenRead(Path.Combine(s.Ablage, "Belege.Zip"))
                     Assert.Equal({"a.pdf", "b.pdf"}, zip.Entries.Select(Function(x) x.Name).OrderBy(Function(x) x))
                 End Using
@@ -97,12 +99,13 @@ Public Class EMailSpeichernTests
     End Sub
 
     <Fact>
-    Public Sub Loeschen_legt_die_EMail_in_den_Papierkorb()
-        MitSitzung({"NachSpeichernEMailLoeschen=1"},
+    Public Sub Loeschen_legt_die_EMail_auch_ohne_Meldungen_in_den_Papierkorb()
+        MitSitzung({"NachSpeichernEMailLoeschen=1", "MeldungenAnzeigen=0"},
             Sub(s)
                 s.Mail("Rechnung", "rechnung.pdf")
                 s.Starten()
                 s.Klick(s.Ribbon.cmd_Ausführen)
+                Assert.Empty(s.Meldungen)
                 Assert.Empty(Directory.GetFiles(s.Posteingang))
                 Assert.Single(Directory.GetFiles(Path.Combine(s.Wurzel, "Postfach", "Postfach", "Gelöschte Elemente")))
             End Sub)
@@ -117,6 +120,16 @@ Public Class EMailSpeichernTests
                 s.Bei("keine Anlage", Sitzung.Ja)
                 s.Klick(s.Ribbon.cmd_Ausführen)
                 Assert.Equal({"Nur Text.MSG"}, s.Dateien())
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Ohne_Auswahl_wird_es_gemeldet()
+        MitSitzung({},
+            Sub(s)
+                s.Starten()
+                s.Klick(s.Ribbon.cmd_Ausführen)
+                Assert.Contains(s.Meldungen, Function(m) m.Contains("Es wurde keine E-Mail ausgewählt"))
             End Sub)
     End Sub
 
@@ -191,13 +204,14 @@ Public Class AlleEMailsSpeichernTests
     End Sub
 
     <Fact>
-    Public Sub Als_PDF_speichern_laesst_die_EMail_ohne_PDF_aus()
-        MitSitzung({"MultiSelectPDFohneAnhangAlsMSGspeichern=1"},
+    Public Sub Als_PDF_speichern_laesst_die_EMail_ohne_PDF_aus_und_loescht_sie_nicht()
+        MitSitzung({"MultiSelectPDFohneAnhangAlsMSGspeichern=1", "NachSpeichernEMailLoeschen=1"},
             Sub(s)
                 DreiMails(s)
                 s.Starten()
                 s.Klick(s.Ribbon.Button5)
                 Assert.Equal({"a.pdf", "b.pdf"}, s.Dateien())
+                Assert.Single(Directory.GetFiles(s.Posteingang))
                 Einstellungen_wie_vorher(s)
             End Sub)
     End Sub
