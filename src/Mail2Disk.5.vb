@@ -103,6 +103,7 @@ Partial Public Class Mail2Disk
                         End If
                     Catch ex As Exception
                         MsgBox("Es ist ein Fehler aufgetreten bei der Outlook Abfrage" & vbCrLf & "Fehler in:  explorer = olApp.Application.ActiveExplorer()" & vbCrLf & "Fehlermeldung: " & ex.ToString, vbCritical, "Fehler bei der Ausführung")
+                        Exit Sub
                     End Try
                     ' Only the first selected item is processed, and any further selection is
                     ' ignored.
@@ -155,14 +156,10 @@ Partial Public Class Mail2Disk
                     For Aktueller_Anhang = 1 To Anhaenge_GesamtAnzahl.Count
                         Dim currentAttachment As Outlook.Attachment = Anhaenge_GesamtAnzahl.Item(Aktueller_Anhang)
                         If IsEmbedded(currentAttachment) Then Continue For
-                        ' Attachments are uploaded only while NUR_PDF_ANHÄNGE_SPEICHERN is True.
-                        ' When it is False, every attachment is skipped.
-                        If NUR_PDF_ANHÄNGE_SPEICHERN = True Then
-                            Dim Dateiname As String = currentAttachment.FileName.ToString
-                            If UCase(Dateiname).EndsWith(".PDF", StringComparison.OrdinalIgnoreCase) = False Then Continue For
-                        Else
-                            Continue For
-                        End If
+                        ' Only PDF attachments are uploaded, whatever NUR_PDF_ANHÄNGE_SPEICHERN says,
+                        ' since flowwer processes PDFs only.
+                        Dim Dateiname As String = currentAttachment.FileName.ToString
+                        If UCase(Dateiname).EndsWith(".PDF", StringComparison.OrdinalIgnoreCase) = False Then Continue For
                         ' SPEICHERORT is joined to the file name without a separator, so it must
                         ' end with a backslash. For example "C:\Temp\" & "a.pdf" gives
                         ' "C:\Temp\a.pdf".
@@ -172,6 +169,9 @@ Partial Public Class Mail2Disk
                         Catch ex As Exception
                             Windows.Forms.Cursor.Current = Cursors.Default
                             MsgBox("Es ist ein Fehler aufgetreten bei der Outlook Abfrage" & vbCrLf & "Fehler in: currentAttachment.SaveAsFile(Speichername)" & vbCrLf & "Fehlermeldung: " & ex.ToString, vbCritical, "Fehler bei der Ausführung")
+                            ' Nothing to upload: the mail stays where it is.
+                            EX_NACH_SPEICHERN_EMAIL_VERSCHIEBEN = True
+                            Continue For
                         End Try
 
                         Dim flowwerAccessToken As String = FlowwerToken
@@ -195,7 +195,8 @@ Partial Public Class Mail2Disk
                             Dim flowwerAdresse As String = "https://" & FlowwerInstanz & ".flowwer2.de/api/Public/documents"
                             Try
                                 ' Only status 200 counts as success. Any other code, including
-                                ' other 2xx codes, is reported as an upload error.
+                                ' other 2xx codes, is reported as an upload error, and the mail
+                                ' then stays where it is.
                                 Dim httpResponseMessage As Net.Http.HttpResponseMessage = Await httpClient.PostAsync(flowwerAdresse, MultipartFormDataContent)
                                 If httpResponseMessage.StatusCode = Net.HttpStatusCode.OK Then
                                     If Chk_MeldungenAnzeigen.Checked = True Then
@@ -210,10 +211,12 @@ Partial Public Class Mail2Disk
                                     Windows.Forms.Cursor.Current = Cursors.Default
                                     MsgBox("Upload wurde mit Fehler beendet" & vbCrLf & "Fehlernummer: " & httpResponseMessage.StatusCode.ToString(), MsgBoxStyle.Information, "Datei Upload nach flowwer2")
                                     Windows.Forms.Cursor.Current = Cursors.WaitCursor
+                                    EX_NACH_SPEICHERN_EMAIL_VERSCHIEBEN = True
                                 End If
                             Catch ex As Exception
                                 Windows.Forms.Cursor.Current = Cursors.Default
                                 MsgBox("Es ist ein Fehler aufgetreten bei der Outlook Abfrage" & vbCrLf & "Fehler in: httpResponseMessage As HttpResponseMessage = Await httpClient.PostAsync(flowwerAdresse, MultipartFormDataContent)" & vbCrLf & "Fehlermeldung: " & ex.ToString, vbCritical, "Fehler bei der Ausführung")
+                                EX_NACH_SPEICHERN_EMAIL_VERSCHIEBEN = True
                             End Try
                         Finally
                             If fileStream IsNot Nothing Then
@@ -301,7 +304,8 @@ Partial Public Class Mail2Disk
                             Windows.Forms.Cursor.Current = Cursors.WaitCursor
                         End Try
                     End If
-                    ' The delete runs only if the move step did not set the failure flag.
+                    ' The delete runs only if no earlier step (save, upload, move) set the failure
+                    ' flag.
                     If NACH_SPEICHERN_EMAIL_LÖSCHEN = True And EX_NACH_SPEICHERN_EMAIL_VERSCHIEBEN = False Then
                         Try
                             selectedItem.Delete()
@@ -322,10 +326,9 @@ Partial Public Class Mail2Disk
                         End Try
                     End If
                     EX_Zaehler_Verarbeitung = EX_Zaehler_Verarbeitung + 1
-                    ' Only one mail is handled per click. EX_Zaehler is 1 when the move and delete
-                    ' steps ran without failure, and 0 otherwise.
+                    ' Only one mail is handled per click. EX_Zaehler is 1 when no step failed, and 0
+                    ' otherwise.
                     If EX_NACH_SPEICHERN_EMAIL_VERSCHIEBEN = False Then EX_Zaehler = EX_Zaehler_Verarbeitung
-                    EX_NACH_SPEICHERN_EMAIL_VERSCHIEBEN = False
                     If MELDUNGENANZEIGEN = True Then
                         If EX_NACH_SPEICHERN_EMAIL_VERSCHIEBEN = False And NACH_SPEICHERN_EMAIL_VERSCHIEBEN = False And NACH_SPEICHERN_EMAIL_LÖSCHEN = False Then
                             MsgBox("Es wurden (" & EX_Zaehler.ToString & ") E-Mails erfolgreich im Verzeichnis" & vbCrLf & SPEICHERORT & vbCrLf & "gespeichert.", MsgBoxStyle.Information + MsgBoxStyle.OkCancel, ADDINNAME & " - Speichern erfolgreich")
@@ -344,6 +347,7 @@ Partial Public Class Mail2Disk
                             AnzahlEncoding(ANZAHLSPEICHERUNGEN_TRIAL)
                         End If
                     End If
+                    EX_NACH_SPEICHERN_EMAIL_VERSCHIEBEN = False
                     Windows.Forms.Cursor.Current = Cursors.Default
                 End If
             End If

@@ -51,6 +51,7 @@ Partial Public Class Mail2Disk
 
         Dim intAnzahl As Integer = 0
         Dim MessageShowen As Boolean = False
+        Dim FehlerImLauf As Boolean = False
         Dim anzahlBearbeiteterMail As Integer = 0
         Dim explorer As Outlook._Explorer
 
@@ -64,6 +65,7 @@ Partial Public Class Mail2Disk
             olSelectedItems = explorer.Selection 'nur die sichtbaren ausgewällçten e-mails, nicht intern beachten!
         Catch ex As Exception
             MsgBox("Es ist ein Fehler aufgetreten bei der Outlook Abfrage" & vbNewLine & "Fehler in:  explorer = olApp.Application.ActiveExplorer()" & vbNewLine & "Fehlermeldung: " & ex.ToString, vbCritical, "Fehler bei der Ausführung")
+            Exit Sub
         End Try
 
         ' Outlook collections are 1-based, so the loop runs from 1 to Count inclusive.
@@ -125,9 +127,8 @@ Partial Public Class Mail2Disk
 
                 If IsEmbedded(varAttachment) Then Continue For
 
-                ' With this flag off no attachment is saved or uploaded, yet the mail still goes
-                ' through the move, delete and counting steps below.
-                If Variablen.NUR_PDF_ANHÄNGE_SPEICHERN Then
+                    ' Only PDF attachments are saved and uploaded, whatever NUR_PDF_ANHÄNGE_SPEICHERN
+                    ' says, since flowwer processes PDFs only.
                     Dim strspeicherort1 As String = varAttachment.FileName.ToString
                     If UCase(strspeicherort1).EndsWith(".PDF", StringComparison.OrdinalIgnoreCase) Then
 
@@ -140,6 +141,9 @@ Partial Public Class Mail2Disk
                         Catch ex As Exception
                             Cursor.Current = Cursors.Default
                             MsgBox("Es ist ein Fehler aufgetreten bei der Outlook Abfrage" & vbNewLine & "Fehler in: currentAttachment.SaveAsFile(Speichername)" & vbNewLine & "Fehlermeldung: " & ex.ToString, vbCritical, "Fehler bei der Ausführung")
+                            ' Nothing to upload: the mail stays where it is.
+                            MessageShowen = True
+                            Continue For
                         End Try
 
                         Dim flowwerToken$ = Variablen.FlowwerToken
@@ -161,8 +165,9 @@ Partial Public Class Mail2Disk
                             Try
                                 httpResponseMessage = Await httpClient.PostAsync(flowwerAdresse, MultipartFormDataContent)
                                 ' Only status 200 counts as success. Any other code is shown by
-                                ' its enum name, for example "Unauthorized" for 401, and
-                                ' processing goes on with the next attachment.
+                                ' its enum name, for example "Unauthorized" for 401, the mail
+                                ' stays where it is, and processing goes on with the next
+                                ' attachment.
                                 If httpResponseMessage.StatusCode = Net.HttpStatusCode.OK Then
                                 Else
                                     Cursor.Current = Cursors.Default
@@ -170,18 +175,18 @@ Partial Public Class Mail2Disk
                                     ' Restores the wait cursor after the dialog, because the rest
                                     ' of the run continues.
                                     Cursor.Current = Cursors.WaitCursor
+                                    MessageShowen = True
                                 End If
                             Catch ex As Exception
                                 Cursor.Current = Cursors.Default
                                 MsgBox("Es ist ein Fehler aufgetreten bei der Outlook Abfrage" & vbNewLine & "Fehler in: httpResponseMessage As HttpResponseMessage = Await httpClient.PostAsync(flowwerAdresse, MultipartFormDataContent)" & vbNewLine & "Fehlermeldung: " & ex.ToString, vbCritical, "Fehler bei der Ausführung")
+                                MessageShowen = True
                             End Try
 
                         End Using
 
                         intAnzahl += 1
                     End If
-
-                End If
 
             Next j
 
@@ -266,10 +271,11 @@ Partial Public Class Mail2Disk
 
             End If
 
-            ' Only mails whose move or delete step raised no error are counted.
+            ' Only mails whose save, upload, move or delete step raised no error are counted.
             If Not MessageShowen Then anzahlBearbeiteterMail += 1
 
-            ' The flag is reset for each mail, so it is always False after the loop ends.
+            ' The flag is reset for each mail; FehlerImLauf keeps a failure for the summary.
+            If MessageShowen Then FehlerImLauf = True
             MessageShowen = False
 
         Next i
@@ -288,14 +294,14 @@ Partial Public Class Mail2Disk
 
             ' These three cases are mutually exclusive. With both move and delete enabled, no
             ' success summary appears.
-            If Not MessageShowen And Not Variablen.NACH_SPEICHERN_EMAIL_VERSCHIEBEN And Not Variablen.NACH_SPEICHERN_EMAIL_LÖSCHEN Then
+            If Not FehlerImLauf And Not Variablen.NACH_SPEICHERN_EMAIL_VERSCHIEBEN And Not Variablen.NACH_SPEICHERN_EMAIL_LÖSCHEN Then
                 MsgBox("Es wurden (" & anzahlBearbeiteterMail.ToString & ") E-Mails erfolgreich im Verzeichnis" & vbNewLine & Variablen.SPEICHERORT & vbNewLine & "gespeichert.", vbInformation, Variablen.ADDINNAME & " - " & "Speichern erfolgreich")
             End If
 
-            If Not MessageShowen And Variablen.NACH_SPEICHERN_EMAIL_VERSCHIEBEN And Not Variablen.NACH_SPEICHERN_EMAIL_LÖSCHEN Then
+            If Not FehlerImLauf And Variablen.NACH_SPEICHERN_EMAIL_VERSCHIEBEN And Not Variablen.NACH_SPEICHERN_EMAIL_LÖSCHEN Then
                 MsgBox("Es wurden (" & anzahlBearbeiteterMail.ToString & ") E-Mails erfolgreich im Verzeichnis" & vbNewLine & Variablen.SPEICHERORT & vbNewLine & "gespeichert und anschließend in den Ordner " & vbNewLine & Variablen.NACH_SPEICHERN_EMAIL_VERSCHIEBEN_NACH & vbNewLine & "verschoben.", vbInformation, Variablen.ADDINNAME & " - " & "Speichern erfolgreich")
             End If
-            If Not MessageShowen And Not Variablen.NACH_SPEICHERN_EMAIL_VERSCHIEBEN And Variablen.NACH_SPEICHERN_EMAIL_LÖSCHEN Then
+            If Not FehlerImLauf And Not Variablen.NACH_SPEICHERN_EMAIL_VERSCHIEBEN And Variablen.NACH_SPEICHERN_EMAIL_LÖSCHEN Then
                 MsgBox("Es wurden (" & anzahlBearbeiteterMail.ToString & ") E-Mails erfolgreich im Verzeichnis" & vbNewLine & Variablen.SPEICHERORT & vbNewLine & "gespeichert und anschließend gelöscht.", vbInformation, Variablen.ADDINNAME & " - " & "Speichern erfolgreich")
             End If
             If Variablen.TRIAL Then
