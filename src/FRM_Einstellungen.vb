@@ -10,7 +10,7 @@ Public Class FRM_Einstellungen
         chk_GesamteEMailSpeichern.Checked = GESAMTE_EMAIL_SPEICHERN
         chk_NurPDFAnzeigen.Checked = NUR_PDF_ANHÄNGE_SPEICHERN
         chk_AlleAnlagenSpeichern.Checked = ALLE_ANLAGEN_SPEICHERN
-        chk_EmbeddedAnhaengeNichtSpeichern.Checked = EMEDDED_ANHÄNGE_NICHT_SPEICHERN
+        chk_EmbeddedAnhaengeNichtSpeichern.Checked = EMBEDDED_ANHÄNGE_NICHT_SPEICHERN
         chk_MultiSelectPDFohneAnhangAlsMSGspeichern.Checked = MULTISELECTPDFOHNEANHANGALSMSGSPEICHERN
         chk_DateienZippen.Checked = DATEIEN_ZIPPEN
         chk_DoppelterDateinameAnpassen.Checked = DOPPELTERDATEINAMEANPASSEN
@@ -68,7 +68,7 @@ Public Class FRM_Einstellungen
         NUR_PDF_ANHÄNGE_SPEICHERN = chk_NurPDFAnzeigen.Checked
         ALLE_ANLAGEN_SPEICHERN = chk_AlleAnlagenSpeichern.Checked
         NUR_AUSGEWÄHLTE_ANLAGEN_SPEICHERN = Not chk_AlleAnlagenSpeichern.Checked
-        EMEDDED_ANHÄNGE_NICHT_SPEICHERN = chk_EmbeddedAnhaengeNichtSpeichern.Checked
+        EMBEDDED_ANHÄNGE_NICHT_SPEICHERN = chk_EmbeddedAnhaengeNichtSpeichern.Checked
         MULTISELECTPDFOHNEANHANGALSMSGSPEICHERN = chk_MultiSelectPDFohneAnhangAlsMSGspeichern.Checked
         DATEIEN_ZIPPEN = chk_DateienZippen.Checked
         DOPPELTERDATEINAMEANPASSEN = chk_DoppelterDateinameAnpassen.Checked

@@ -36,11 +36,11 @@ Partial Public Class Mail2Disk
         Else
             ' Runs with whatever save mode the settings currently hold, unlike the other buttons,
             ' which force a mode.
-            AlleEMailsSpeicherrn()
+            AlleEMailsSpeichern()
         End If
 
     End Sub
-    Public Sub AlleEMailsSpeicherrn()
+    Public Sub AlleEMailsSpeichern()
 
         '''Selektierte E-Mails speichern
         Dim msgboxer As Integer
@@ -50,8 +50,8 @@ Partial Public Class Mail2Disk
             msgboxer = MsgBox("Es wurde noch kein Speicherort für Ihre E-Mail/Anhänge definiert. Bitte definieren Sie einen Speicherort unter 'Einstellungen'." & vbCrLf &
                               "Sollen das Einstellungsfenster jetzt geöffnet werden?", MsgBoxStyle.YesNo + MsgBoxStyle.Question, ADDINNAME & " - Fehlende Einstellungen")
             If msgboxer = MsgBoxResult.Yes Then
-                Dim Einstellungen_Oeffenen As New FRM_Einstellungen
-                Einstellungen_Oeffenen.ShowDialog()
+                Dim Einstellungen_Oeffnen As New FRM_Einstellungen
+                Einstellungen_Oeffnen.ShowDialog()
             End If
             Exit Sub
         End If
@@ -61,8 +61,8 @@ Partial Public Class Mail2Disk
             msgboxer = MsgBox("Der angegebene Speicherort für Ihre E-Mail/Anhänge existiert nicht oder Sie haben keinen Zugriff. Bitte definieren Sie einen Speicherort unter 'Einstellungen'." & vbCrLf &
                               "Sollen das Einstellungsfenster jetzt geöffnet werden?", MsgBoxStyle.YesNo + MsgBoxStyle.Question, ADDINNAME & " - Fehlende Einstellungen")
             If msgboxer = MsgBoxResult.Yes Then
-                Dim Einstellungen_Oeffenen As New FRM_Einstellungen
-                Einstellungen_Oeffenen.ShowDialog()
+                Dim Einstellungen_Oeffnen As New FRM_Einstellungen
+                Einstellungen_Oeffnen.ShowDialog()
             End If
             Exit Sub
 
@@ -73,8 +73,8 @@ Partial Public Class Mail2Disk
             msgboxer = MsgBox("Sie haben noch keine Einstellungen getroffen wie Ihre E-Mail abgespeichert werden soll. Bitte definieren ob Sie nur PDF Anhänge oder die gesamte E-Mail speichern möchten unter 'Einstellungen'." & vbCrLf &
                               "Sollen das Einstellungsfenster jetzt geöffnet werden?", MsgBoxStyle.YesNo + MsgBoxStyle.Question, ADDINNAME & " - Fehlende Einstellungen")
             If msgboxer = MsgBoxResult.Yes Then
-                Dim Einstellungen_Oeffenen As New FRM_Einstellungen
-                Einstellungen_Oeffenen.ShowDialog()
+                Dim Einstellungen_Oeffnen As New FRM_Einstellungen
+                Einstellungen_Oeffnen.ShowDialog()
             End If
             Exit Sub
         End If
@@ -118,7 +118,7 @@ Partial Public Class Mail2Disk
                 Dim EMailDateiname As String
 ' Target of the GoTo in the attachment branch. Code placed between this label and the Try below
 ' also runs for mails arriving from that jump.
-EritemSheitlt:
+EMailAlsMsgSpeichern:
                 Try
                     If DATEIEN_ZIPPEN = True Then
                         ' Each MSG gets its own fresh temp directory, so CreateFromDirectory packs
@@ -227,7 +227,7 @@ EritemSheitlt:
                         ' saved attachment is saved as MSG (or zipped MSG) even though
                         ' GESAMTE_EMAIL_SPEICHERN is False. After the jump, this Try's Catch no
                         ' longer covers the save; the MSG branch's own handler does.
-                        GoTo EritemSheitlt
+                        GoTo EMailAlsMsgSpeichern
                     End If
                 Catch
                     ' An attachment failure also blocks the move or delete for this mail.
@@ -336,7 +336,7 @@ EritemSheitlt:
 
     End Sub
 
-    Public Sub ButtonVerhaltenAnpasssen()
+    Public Sub ButtonVerhaltenAnpassen()
         Cursor.Current = Cursors.WaitCursor
         ' The flag names do not match the control names. Button1 drives cmd_Ausführen, Button2
         ' drives Button3, Button3 drives Button5, Button4 drives Button4, and Button5 drives
@@ -439,18 +439,18 @@ EritemSheitlt:
             ' Forces whole-MSG mode for this one run and restores the three settings afterwards.
             ' DATEIEN_ZIPPEN and the move/delete settings still apply. An early Exit Sub inside
             ' the run still returns here, so the restore happens.
-            Dim boolnurpfd As Boolean = NUR_PDF_ANHÄNGE_SPEICHERN
+            Dim boolnurpdf As Boolean = NUR_PDF_ANHÄNGE_SPEICHERN
             Dim boolgesamteemail As Boolean = GESAMTE_EMAIL_SPEICHERN
-            Dim boolmultislectpdfohneAnhangsMsgspeicheern As Boolean = MULTISELECTPDFOHNEANHANGALSMSGSPEICHERN
+            Dim boolmultiselectpdfohneAnhangAlsMsgspeichern As Boolean = MULTISELECTPDFOHNEANHANGALSMSGSPEICHERN
             NUR_PDF_ANHÄNGE_SPEICHERN = False
             GESAMTE_EMAIL_SPEICHERN = True
             MULTISELECTPDFOHNEANHANGALSMSGSPEICHERN = False
 
-            AlleEMailsSpeicherrn()
+            AlleEMailsSpeichern()
 
-            NUR_PDF_ANHÄNGE_SPEICHERN = boolnurpfd
+            NUR_PDF_ANHÄNGE_SPEICHERN = boolnurpdf
             GESAMTE_EMAIL_SPEICHERN = boolgesamteemail
-            MULTISELECTPDFOHNEANHANGALSMSGSPEICHERN = boolmultislectpdfohneAnhangsMsgspeicheern
+            MULTISELECTPDFOHNEANHANGALSMSGSPEICHERN = boolmultiselectpdfohneAnhangAlsMsgspeichern
         End If
     End Sub
 
@@ -473,20 +473,20 @@ EritemSheitlt:
 
             End If
         Else
-            Dim boolnurpfd As Boolean = NUR_PDF_ANHÄNGE_SPEICHERN
+            Dim boolnurpdf As Boolean = NUR_PDF_ANHÄNGE_SPEICHERN
             Dim boolgesamteemail As Boolean = GESAMTE_EMAIL_SPEICHERN
-            Dim boolmultislectpdfohneAnhangsMsgspeicheern As Boolean = MULTISELECTPDFOHNEANHANGALSMSGSPEICHERN
+            Dim boolmultiselectpdfohneAnhangAlsMsgspeichern As Boolean = MULTISELECTPDFOHNEANHANGALSMSGSPEICHERN
             ' PDF-only run without the MSG fallback. Mails without a PDF attachment are left
             ' unsaved and are not moved or deleted.
             NUR_PDF_ANHÄNGE_SPEICHERN = True
             GESAMTE_EMAIL_SPEICHERN = False
             MULTISELECTPDFOHNEANHANGALSMSGSPEICHERN = False
 
-            AlleEMailsSpeicherrn()
+            AlleEMailsSpeichern()
 
-            NUR_PDF_ANHÄNGE_SPEICHERN = boolnurpfd
+            NUR_PDF_ANHÄNGE_SPEICHERN = boolnurpdf
             GESAMTE_EMAIL_SPEICHERN = boolgesamteemail
-            MULTISELECTPDFOHNEANHANGALSMSGSPEICHERN = boolmultislectpdfohneAnhangsMsgspeicheern
+            MULTISELECTPDFOHNEANHANGALSMSGSPEICHERN = boolmultiselectpdfohneAnhangAlsMsgspeichern
         End If
     End Sub
 
@@ -509,9 +509,9 @@ EritemSheitlt:
 
             End If
         Else
-            Dim boolnurpfd As Boolean = NUR_PDF_ANHÄNGE_SPEICHERN
+            Dim boolnurpdf As Boolean = NUR_PDF_ANHÄNGE_SPEICHERN
             Dim boolgesamteemail As Boolean = GESAMTE_EMAIL_SPEICHERN
-            Dim boolmultislectpdfohneAnhangsMsgspeicheern As Boolean = MULTISELECTPDFOHNEANHANGALSMSGSPEICHERN
+            Dim boolmultiselectpdfohneAnhangAlsMsgspeichern As Boolean = MULTISELECTPDFOHNEANHANGALSMSGSPEICHERN
 
             ' PDF-only run with the MSG fallback. Mails without a PDF attachment are saved whole
             ' instead.
@@ -519,11 +519,11 @@ EritemSheitlt:
             GESAMTE_EMAIL_SPEICHERN = False
             MULTISELECTPDFOHNEANHANGALSMSGSPEICHERN = True
 
-            AlleEMailsSpeicherrn()
+            AlleEMailsSpeichern()
 
-            NUR_PDF_ANHÄNGE_SPEICHERN = boolnurpfd
+            NUR_PDF_ANHÄNGE_SPEICHERN = boolnurpdf
             GESAMTE_EMAIL_SPEICHERN = boolgesamteemail
-            MULTISELECTPDFOHNEANHANGALSMSGSPEICHERN = boolmultislectpdfohneAnhangsMsgspeicheern
+            MULTISELECTPDFOHNEANHANGALSMSGSPEICHERN = boolmultiselectpdfohneAnhangAlsMsgspeichern
         End If
     End Sub
 

@@ -375,7 +375,7 @@ Cmd_Ausführen_Click_Alle:
         Dim liste_destfolder As New List(Of String)
         Dim i1 As Integer
         Dim Wert As String = S
-        Dim cc9 As Boolean = True
+        Dim ersterTeil As Boolean = True
         Dim nDepth As Integer
 
         If Not Wert.EndsWith("\") Then
@@ -390,10 +390,10 @@ Cmd_Ausführen_Click_Alle:
             i1 = InStr(Wert, "\")
 
             If Not i1 = 0 Then
-                If Not cc9 Then
+                If Not ersterTeil Then
                     liste_destfolder.Add(Microsoft.VisualBasic.Left(Wert, i1 - 1))
                 Else
-                    cc9 = False
+                    ersterTeil = False
                 End If
 
                 Wert = Microsoft.VisualBasic.Right(Wert, Len(Wert) - i1)
@@ -407,17 +407,17 @@ Cmd_Ausführen_Click_Alle:
     End Function
 
     ''' <summary>
-    ''' Returns True for attachments that should not be saved. When EMEDDED_ANHÄNGE_NICHT_SPEICHERN
+    ''' Returns True for attachments that should not be saved. When EMBEDDED_ANHÄNGE_NICHT_SPEICHERN
     ''' is False, every attachment counts as saveable.
     ''' </summary>
     Function IsEmbedded(ByVal attachment As Microsoft.Office.Interop.Outlook.Attachment) As Boolean
         Dim sPR_ATTACH_METHOD As String
-        Dim sPR_ATTACHMENT_HIDDEN As String
+        Dim sPR_ATTACH_FLAGS As String
         Dim nAttachMethod As Integer
-        Dim bAttachHidden As Integer
+        Dim nAttachFlags As Integer
 
         Try
-            If EMEDDED_ANHÄNGE_NICHT_SPEICHERN = False Then
+            If EMBEDDED_ANHÄNGE_NICHT_SPEICHERN = False Then
                 Return False
             End If
 
@@ -435,11 +435,11 @@ Cmd_Ausführen_Click_Alle:
                 Return True
             End If
 
-            sPR_ATTACHMENT_HIDDEN = "http://schemas.microsoft.com/mapi/proptag/0x37140003"
-            bAttachHidden = attachment.PropertyAccessor.GetProperty(sPR_ATTACHMENT_HIDDEN)
+            sPR_ATTACH_FLAGS = "http://schemas.microsoft.com/mapi/proptag/0x37140003"
+            nAttachFlags = attachment.PropertyAccessor.GetProperty(sPR_ATTACH_FLAGS)
 
-            ' The check compares the raw value of the hidden-attachment property with 4.
-            If bAttachHidden = 4 Then
+            ' The check compares the raw value of the attach-flags property with 4.
+            If nAttachFlags = 4 Then
                 Return True
             End If
         Catch
@@ -546,10 +546,10 @@ Cmd_Ausführen_Click_Alle:
                     " Möglicherweise ist der volle Funktionsumfang der Anwendung nicht gewährleistet.", MsgBoxStyle.Critical, ADDINNAME & " - Fehler")
         End Try
 
-        ' cmd_Ausführen is hidden first, and ButtonVerhaltenAnpasssen is called afterwards with
+        ' cmd_Ausführen is hidden first, and ButtonVerhaltenAnpassen is called afterwards with
         ' that state.
         cmd_Ausführen.Visible = False
-        ButtonVerhaltenAnpasssen()
+        ButtonVerhaltenAnpassen()
 
     End Sub
     Private Sub Button1_Click(sender As Object, e As RibbonControlEventArgs) Handles cmd_Ueber.Click
@@ -607,7 +607,7 @@ Cmd_Ausführen_Click_Alle:
     End Function
 
     ''' <summary>
-    ''' Same dialog as Button2, but cmd_Ausführen is not hidden before ButtonVerhaltenAnpasssen
+    ''' Same dialog as Button2, but cmd_Ausführen is not hidden before ButtonVerhaltenAnpassen
     ''' runs.
     ''' </summary>
     Private Sub Group2_DialogLauncherClick(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles GroupDISKEinstellungen.DialogLauncherClick
@@ -619,7 +619,7 @@ Cmd_Ausführen_Click_Alle:
                     " Möglicherweise ist der volle Funktionsumfang der Anwendung nicht gewährleistet.", MsgBoxStyle.Critical, ADDINNAME & " - Fehler")
         End Try
 
-        ButtonVerhaltenAnpasssen()
+        ButtonVerhaltenAnpassen()
 
     End Sub
 

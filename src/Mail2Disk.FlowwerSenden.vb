@@ -31,14 +31,14 @@ Partial Public Class Mail2Disk
 
     Private Sub Button12_Click(ByVal sender As Object, ByVal e As RibbonControlEventArgs) Handles Button12.Click     'Einstellungen
         Try
-            Dim _formCOD As New FRM_Einstellungen()
-            _formCOD.ShowDialog()
+            Dim dlgEinst As New FRM_Einstellungen()
+            dlgEinst.ShowDialog()
         Catch
             MsgBox("Die Funktion 'Button12_Click' hat einen Fehler verursacht. Möglicherweise ist der volle Funktionsumfang der Anwendung nicht gewährleistet.", vbCritical, ADDINNAME & " - Fehler")
         End Try
         ' These lines sit outside the Try, so they run even when the settings dialog threw.
         cmd_Ausführen.Visible = False
-        ButtonVerhaltenAnpasssen()
+        ButtonVerhaltenAnpassen()
     End Sub
     Private WithEvents Upload As System.Net.WebClient
 
@@ -50,8 +50,8 @@ Partial Public Class Mail2Disk
     End Sub
     Private Sub Button7_Click(ByVal sender As Object, ByVal e As RibbonControlEventArgs) Handles Button7.Click     'Über
         Try
-            Dim _formCOD As New FRM_Ueber()
-            _formCOD.ShowDialog()
+            Dim dlgabout As New FRM_Ueber()
+            dlgabout.ShowDialog()
         Catch
             MsgBox("Die Funktion 'Button1_Click' hat einen Fehler verursacht. Möglicherweise ist der volle Funktionsumfang der Anwendung nicht gewährleistet.", vbCritical, ADDINNAME & " - Fehler")
         End Try
@@ -59,8 +59,8 @@ Partial Public Class Mail2Disk
 
     Private Sub Button8_Click(ByVal sender As Object, ByVal e As RibbonControlEventArgs) Handles Button8.Click      'Lizenzverwaltung
         Try
-            Dim _formCOD As New FRM_Lizenzierung()
-            _formCOD.ShowDialog()
+            Dim dlgLizenz As New FRM_Lizenzierung()
+            dlgLizenz.ShowDialog()
             ' Once licensing leaves TRIAL False, Button1 is both disabled and hidden.
             If TRIAL = False Then
                 Button1.Enabled = False

@@ -108,9 +108,9 @@ Partial Public Class Mail2Disk
             KeyValue = My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Software\GARVENIA\EMail2Disk\Einstellungen", "EmbeddedAnhaengeNichtSpeichern", "0")
             If IsNothing(KeyValue) Then KeyValue = "0"
             If KeyValue.ToString = "1" Then
-                EMEDDED_ANHÄNGE_NICHT_SPEICHERN = True
+                EMBEDDED_ANHÄNGE_NICHT_SPEICHERN = True
             Else
-                EMEDDED_ANHÄNGE_NICHT_SPEICHERN = False
+                EMBEDDED_ANHÄNGE_NICHT_SPEICHERN = False
             End If
 
             '-------------------------------------------------------------------------------------------------------------------------
@@ -313,7 +313,7 @@ Partial Public Class Mail2Disk
             '-------------------------------------------------------------------------------------------------------------------------
             ' Button-Verhalten anpassen
             '-------------------------------------------------------------------------------------------------------------------------
-            Call ButtonVerhaltenAnpasssen()
+            Call ButtonVerhaltenAnpassen()
             '-------------------------------------------------------------------------------------------------------------------------
             ' Lizenz überprüfen 
             '-------------------------------------------------------------------------------------------------------------------------
