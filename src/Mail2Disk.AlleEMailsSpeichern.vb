@@ -98,7 +98,7 @@ Partial Public Class Mail2Disk
         Dim mailSelection As Outlook.Selection
         Dim oExplorer As Outlook._Explorer
         Dim myMail As Object
-        Dim istMail As Boolean
+        Dim etwasGespeichert As Boolean
 
         oExplorer = myOutlookApp.Application.ActiveExplorer()
         ' Selects every item in the active folder, replacing the user's selection. The run
@@ -108,7 +108,7 @@ Partial Public Class Mail2Disk
 
         'E-Mail durchlaufen die markiert sind/Anhänge holen und in angegebenes Verzeichnis verschieben
         For countM = 1 To mailSelection.Count
-            istMail = False
+            etwasGespeichert = False
             myMail = mailSelection.Item(countM)
             ' Items that are not mails, such as meeting requests or reports, are skipped. They
             ' still occupy selection positions, which matters for MailAnzahl.
@@ -142,7 +142,7 @@ EMailAlsMsgSpeichern:
                         'EMail als MSG Speichern in Zielpfad
                         currentmail.SaveAs(EMailDateiname)
                     End If
-                    istMail = True
+                    etwasGespeichert = True
                     anzgespeicherteEMails += 1
                 Catch
                     ' Setting the flag keeps this mail from being moved or deleted. Answering Yes
@@ -186,9 +186,9 @@ EMailAlsMsgSpeichern:
                                         Anhangspfad = FixFileNameDoppelt(SPEICHERORT & FixFileName(currentAttachment.FileName))
                                     End If
                                     currentAttachment.SaveAsFile(Anhangspfad)
-                                    ' istMail now means at least one file was written for this
-                                    ' mail. It decides between the zip and the MSG fallback below.
-                                    istMail = True
+                                    ' etwasGespeichert decides between the zip and the MSG fallback
+                                    ' below.
+                                    etwasGespeichert = True
                                     anzgespeicherteEMails += 1
                                 End If
                             Else
@@ -199,7 +199,7 @@ EMailAlsMsgSpeichern:
                                     Anhangspfad = FixFileNameDoppelt(SPEICHERORT & FixFileName(currentAttachment.FileName))
                                 End If
                                 currentAttachment.SaveAsFile(Anhangspfad)
-                                istMail = True
+                                etwasGespeichert = True
                                 anzgespeicherteEMails += 1
 
                             End If
@@ -210,10 +210,10 @@ EMailAlsMsgSpeichern:
                     Next
 
                     If Marshal.IsComObject(Anlagen) Then Marshal.ReleaseComObject(Anlagen)
-                    If istMail = False And DATEIEN_ZIPPEN = True Then Directory.Delete(TmpVerzeichnis, True)
+                    If etwasGespeichert = False And DATEIEN_ZIPPEN = True Then Directory.Delete(TmpVerzeichnis, True)
                     ' No zip is created for a mail from which no attachment was saved. The zip is
                     ' named after the mail's subject, not after the attachments.
-                    If istMail = True And DATEIEN_ZIPPEN = True Then
+                    If etwasGespeichert = True And DATEIEN_ZIPPEN = True Then
                         'Alle Anlagen zippen wenn mind eine ist da
                         ZipFile.CreateFromDirectory(TmpVerzeichnis, FixFileNameDoppelt(SPEICHERORT & FixFileName(currentmail.Subject) & ".Zip"), CompressionLevel.Optimal, False)
                         Try
@@ -221,7 +221,7 @@ EMailAlsMsgSpeichern:
                         Catch
 
                         End Try
-                    ElseIf MULTISELECTPDFOHNEANHANGALSMSGSPEICHERN = True And istMail = False Then
+                    ElseIf MULTISELECTPDFOHNEANHANGALSMSGSPEICHERN = True And etwasGespeichert = False Then
                         ' Jump back into the whole-message branch: with
                         ' MULTISELECTPDFOHNEANHANGALSMSGSPEICHERN set, a mail that yielded no
                         ' saved attachment is saved as MSG (or zipped MSG) even though
@@ -248,7 +248,7 @@ EMailAlsMsgSpeichern:
             End If
 
             ' A mail from which nothing was saved is neither moved nor deleted.
-            If NACH_SPEICHERN_EMAIL_VERSCHIEBEN = True And Not fehlerbeimSpeichern And istMail Then
+            If NACH_SPEICHERN_EMAIL_VERSCHIEBEN = True And Not fehlerbeimSpeichern And etwasGespeichert Then
                 Try
                     ' The target path is resolved below the default Inbox as in Cmd_Ausführen_Click:
                     ' element 0 of TiefeDerOrdnerErmitteln stands for the Inbox, each further one is a
@@ -280,7 +280,7 @@ EMailAlsMsgSpeichern:
             End If
             ' Runs after the move step, and only if something was saved and neither the save nor
             ' the move failed for this mail.
-            If NACH_SPEICHERN_EMAIL_LÖSCHEN = True And Not fehlerbeimSpeichern And istMail Then
+            If NACH_SPEICHERN_EMAIL_LÖSCHEN = True And Not fehlerbeimSpeichern And etwasGespeichert Then
                 Try
                     currentmail.Delete()
 

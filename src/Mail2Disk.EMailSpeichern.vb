@@ -92,9 +92,9 @@ Partial Public Class Mail2Disk
         Cursor.Current = Cursors.WaitCursor
 
         Dim oApp As New Microsoft.Office.Interop.Outlook.Application
-        Dim selectedFolder As Outlook._Explorer = oApp.Application.ActiveExplorer
+        Dim oExplorer As Outlook._Explorer = oApp.Application.ActiveExplorer
         '03.09.2021
-        Dim oMailItems As Outlook.Selection = selectedFolder.Selection
+        Dim oMailItems As Outlook.Selection = oExplorer.Selection
 
         ' Only the first item of the selection (1-based) is processed. Any further selected items
         ' are left alone.
