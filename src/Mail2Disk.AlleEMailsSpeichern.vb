@@ -87,7 +87,6 @@ Partial Public Class Mail2Disk
         Dim myOutlookApp As Outlook.Application = New Outlook.Application
 
         Dim currentmail As Outlook._MailItem = Nothing
-        Dim anzgespeicherteEMails As Integer = 0
         Dim MailAnzahl As Integer = 0
         Dim TmpVerzeichnis As String = ""
 
@@ -143,7 +142,6 @@ EMailAlsMsgSpeichern:
                         currentmail.SaveAs(EMailDateiname)
                     End If
                     etwasGespeichert = True
-                    anzgespeicherteEMails += 1
                 Catch
                     ' Setting the flag keeps this mail from being moved or deleted. Answering Yes
                     ' ends the whole run, so later mails stay untouched and the success message
@@ -175,10 +173,9 @@ EMailAlsMsgSpeichern:
                         ' counted.
                         If Not IsEmbedded(currentAttachment) Then
                             If NUR_PDF_ANHÄNGE_SPEICHERN = True Then
-                                Dim Pruefstring As String = currentAttachment.FileName.ToString()
                                 ' Only the file name's extension is checked, case-insensitively.
                                 ' The file content is not inspected.
-                                If UCase(Pruefstring).EndsWith(".PDF") Then
+                                If UCase(currentAttachment.FileName).EndsWith(".PDF") Then
                                     Dim Anhangspfad As String
                                     If DATEIEN_ZIPPEN = True Then
                                         Anhangspfad = FixFileNameDoppelt(TmpVerzeichnis & FixFileName(currentAttachment.FileName))
@@ -189,7 +186,6 @@ EMailAlsMsgSpeichern:
                                     ' etwasGespeichert decides between the zip and the MSG fallback
                                     ' below.
                                     etwasGespeichert = True
-                                    anzgespeicherteEMails += 1
                                 End If
                             Else
                                 Dim Anhangspfad As String
@@ -200,7 +196,6 @@ EMailAlsMsgSpeichern:
                                 End If
                                 currentAttachment.SaveAsFile(Anhangspfad)
                                 etwasGespeichert = True
-                                anzgespeicherteEMails += 1
 
                             End If
                         End If

@@ -159,11 +159,9 @@ Cmd_Ausführen_Click_Alle:
                     oAttachment = oAT.Item(lngi)
                     If IsEmbedded(oAttachment) = False Then
                         If NUR_PDF_ANHÄNGE_SPEICHERN Then
-                            Dim Extension As String
-                            Extension = oAttachment.FileName.ToString
                             ' The comparison is case-insensitive through UCase. "rechnung.pdf"
                             ' matches, but "x.pdf.exe" does not.
-                            If UCase(Extension).EndsWith(".PDF") Then
+                            If UCase(oAttachment.FileName).EndsWith(".PDF") Then
                                 If DATEIEN_ZIPPEN Then
                                     datei = FixFileNameDoppelt(pathnichtzippen & FixFileName(oAttachment.FileName))
                                 Else
@@ -464,9 +462,8 @@ Cmd_Ausführen_Click_Alle:
             '2022.01.21
             Dim invalidChars = IO.Path.GetInvalidFileNameChars()
             If pFileName.IndexOfAny(invalidChars) >= 0 Then
-                Dim cleanFileName = invalidChars.Aggregate(pFileName, Function(current, invalidChar) _
-                                                                              current.Replace(invalidChar, Convert.ToChar("_")))
-                pFileName = cleanFileName
+                pFileName = invalidChars.Aggregate(pFileName, Function(current, invalidChar) _
+                                                                  current.Replace(invalidChar, "_"c))
             End If
 
             ' Umlauts are transliterated only in zip mode, e.g. "Übersicht.pdf" becomes
@@ -495,20 +492,17 @@ Cmd_Ausführen_Click_Alle:
     ''' </summary>
     Private Function FixFileNameDoppelt(ByVal pfilename As String) As String
         Dim returnvalue = pfilename
-        Dim alter_filename As String
         Dim pfad, filebase, extension As String
 
         Try
             If DOPPELTERDATEINAMEANPASSEN = True Then
                 '2022.01.21
-                alter_filename = pfilename
                 ' Spaces are removed from the file name after the last backslash; the folder part
                 ' stays as it is. The result can therefore differ from the input even when there is
                 ' no duplicate.
                 pfilename = Microsoft.VisualBasic.Left(pfilename, InStrRev(pfilename, "\")) & Replace(Mid(pfilename, InStrRev(pfilename, "\") + 1), " ", "")
                 If Not System.IO.File.Exists(pfilename) Then
-                    returnvalue = pfilename
-                    Return returnvalue
+                    Return pfilename
                 Else '25.02.2022
                     pfad = System.IO.Path.GetDirectoryName(pfilename)
                     filebase = System.IO.Path.GetFileNameWithoutExtension(pfilename)
@@ -525,8 +519,7 @@ Cmd_Ausführen_Click_Alle:
                     ' same second.
                     DATEIZÄHLER = DATEIZÄHLER + 1
                     If System.IO.File.Exists(pfilename) Then GoTo 1
-                    returnvalue = pfilename
-                    Return returnvalue
+                    Return pfilename
                 End If
             End If
         Catch

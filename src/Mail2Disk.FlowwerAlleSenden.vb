@@ -49,7 +49,6 @@ Partial Public Class Mail2Disk
         Dim varAttachments As Outlook.Attachments
         Dim varAttachment As Outlook.Attachment
 
-        Dim intAnzahl As Integer = 0
         Dim MessageShowen As Boolean = False
         Dim FehlerImLauf As Boolean = False
         Dim anzahlBearbeiteterMail As Integer = 0
@@ -93,23 +92,19 @@ Partial Public Class Mail2Disk
                 Continue For
             End Try
 
-            Dim varSourceAttachments As Outlook.Attachments
-            varSourceAttachments = olMail.Attachments
-
-
             Dim PDFFlag As Boolean = False
             ' The first pass only decides whether the mail qualifies. A mail with no attachment,
             ' or with only embedded ones, stays where it is.
-            If varSourceAttachments.Count = 0 Then
+            If varAttachments.Count = 0 Then
                 intNoPDFFile += 1
                 Continue For
             End If
 
-            For j As Integer = 1 To varSourceAttachments.Count
-                varAttachment = varSourceAttachments.Item(j)
+            For j As Integer = 1 To varAttachments.Count
+                varAttachment = varAttachments.Item(j)
 
                 ' Upper-casing first makes "Rechnung.pdf" and "RECHNUNG.PDF" both match.
-                If Not IsEmbedded(varAttachment) And UCase(varAttachment.FileName.ToString).EndsWith(".PDF") Then
+                If Not IsEmbedded(varAttachment) And UCase(varAttachment.FileName).EndsWith(".PDF") Then
                     PDFFlag = True
                 End If
             Next j
@@ -122,15 +117,14 @@ Partial Public Class Mail2Disk
 
             ' The second pass saves and uploads. Embedded attachments are skipped here as well, so
             ' both passes agree on which files count.
-            For j As Integer = 1 To varSourceAttachments.Count
-                varAttachment = varSourceAttachments.Item(j)
+            For j As Integer = 1 To varAttachments.Count
+                varAttachment = varAttachments.Item(j)
 
                 If IsEmbedded(varAttachment) Then Continue For
 
                     ' Only PDF attachments are saved and uploaded, whatever NUR_PDF_ANHÄNGE_SPEICHERN
                     ' says, since flowwer processes PDFs only.
-                    Dim strspeicherort1 As String = varAttachment.FileName.ToString
-                    If UCase(strspeicherort1).EndsWith(".PDF", StringComparison.OrdinalIgnoreCase) Then
+                    If UCase(varAttachment.FileName).EndsWith(".PDF", StringComparison.OrdinalIgnoreCase) Then
 
 
                         ' The file is written into SPEICHERORT first and then read back from disk
@@ -146,14 +140,13 @@ Partial Public Class Mail2Disk
                             Continue For
                         End Try
 
-                        Dim flowwerToken$ = Variablen.FlowwerToken
                         Dim DateiUploadName = New FileInfo(Speichername)
                         Using fileStream = DateiUploadName.OpenRead
                             Dim MultipartFormDataContent As New MultipartFormDataContent
 
                             ' The API key travels as a header on the multipart content itself, so
                             ' it is sent together with the body.
-                            MultipartFormDataContent.Headers.Add("X-CoreDMS-ApiKey", flowwerToken)
+                            MultipartFormDataContent.Headers.Add("X-CoreDMS-ApiKey", Variablen.FlowwerToken)
 
                             ' The part is sent under the field name "transmittedFile" and carries
                             ' the saved file's name, not the attachment's original name.
@@ -184,14 +177,12 @@ Partial Public Class Mail2Disk
                             End Try
 
                         End Using
-
-                        intAnzahl += 1
                     End If
 
             Next j
 
             ' Release the Attachments object.
-            If Marshal.IsComObject(varSourceAttachments) Then Marshal.ReleaseComObject(varSourceAttachments)
+            If Marshal.IsComObject(varAttachments) Then Marshal.ReleaseComObject(varAttachments)
 
 
             If Variablen.NACH_SPEICHERN_EMAIL_VERSCHIEBEN And MessageShowen = False Then

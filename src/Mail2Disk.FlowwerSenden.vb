@@ -91,7 +91,6 @@ Partial Public Class Mail2Disk
                     Dim explorer As Outlook._Explorer
                     Dim selection As Outlook.Selection = Nothing
                     Dim selectedItem As Outlook._MailItem = Nothing
-                    Dim zählerMails As Integer = 0
                     Dim EX_NACH_SPEICHERN_EMAIL_VERSCHIEBEN As Boolean = False
                     Dim EX_Zaehler As Integer = 0
                     Try
@@ -115,14 +114,14 @@ Partial Public Class Mail2Disk
                     End If
 
                     Dim EX_Zaehler_Verarbeitung As Integer = 0
-                    Dim Anhaenge_GesamtAnzahl2 As Outlook.Attachments
+                    Dim Anhaenge As Outlook.Attachments
                     '---------------------Check ob die E-Mail auch einen PDF Anhang hat
                     Try
                         If IsNothing(selectedItem) Then
                             MsgBox("Die selektierte E-Mail verfügt über keinen PDF-Anhang oder ist nicht vom Type 'Mail' und kann nicht verarbeitet werden." & vbCrLf & "Diese E-Mail kann nicht ohne Anhang an den Flowwer gesendet werden. Flowwer kann nur PDF Anhänge verarbeiten.", MsgBoxStyle.Information, "E-Mail ohne PDF-Anhang.")
                             Exit Sub
                         End If
-                        Anhaenge_GesamtAnzahl2 = selectedItem.Attachments
+                        Anhaenge = selectedItem.Attachments
                     Catch
                         MsgBox("Die selektierte E-Mail verfügt über keinen PDF-Anhang oder ist nicht vom Type 'Mail' und kann nicht verarbeitet werden." & vbCrLf & "Diese E-Mail kann nicht ohne Anhang an den Flowwer gesendet werden. Flowwer kann nur PDF Anhänge verarbeiten.", MsgBoxStyle.Information, "E-Mail ohne PDF-Anhang.")
                         Exit Sub
@@ -136,14 +135,12 @@ Partial Public Class Mail2Disk
                         Exit Sub
                     End If
 
-                    Dim Anhaenge_GesamtAnzahl As Outlook.Attachments
-                    Anhaenge_GesamtAnzahl = selectedItem.Attachments
                     Dim PDF_Enthalten As Boolean = False
-                    For i = 1 To Anhaenge_GesamtAnzahl.Count
-                        Dim EX_CurrentAttachment As Outlook.Attachment = Anhaenge_GesamtAnzahl.Item(i)
+                    For i = 1 To Anhaenge.Count
+                        Dim EX_CurrentAttachment As Outlook.Attachment = Anhaenge.Item(i)
                         ' Embedded attachments never count. The name test is case-insensitive, so
                         ' "Rechnung.PDF" and "a.pdf" qualify but "a.pdf.zip" does not.
-                        If Not IsEmbedded(EX_CurrentAttachment) And UCase(EX_CurrentAttachment.FileName.ToString).EndsWith(".PDF") Then
+                        If Not IsEmbedded(EX_CurrentAttachment) And UCase(EX_CurrentAttachment.FileName).EndsWith(".PDF") Then
                             PDF_Enthalten = True
                         End If
                     Next
@@ -153,13 +150,12 @@ Partial Public Class Mail2Disk
                         Exit Sub
                     End If
 
-                    For Aktueller_Anhang = 1 To Anhaenge_GesamtAnzahl.Count
-                        Dim currentAttachment As Outlook.Attachment = Anhaenge_GesamtAnzahl.Item(Aktueller_Anhang)
+                    For Aktueller_Anhang = 1 To Anhaenge.Count
+                        Dim currentAttachment As Outlook.Attachment = Anhaenge.Item(Aktueller_Anhang)
                         If IsEmbedded(currentAttachment) Then Continue For
                         ' Only PDF attachments are uploaded, whatever NUR_PDF_ANHÄNGE_SPEICHERN says,
                         ' since flowwer processes PDFs only.
-                        Dim Dateiname As String = currentAttachment.FileName.ToString
-                        If UCase(Dateiname).EndsWith(".PDF", StringComparison.OrdinalIgnoreCase) = False Then Continue For
+                        If UCase(currentAttachment.FileName).EndsWith(".PDF", StringComparison.OrdinalIgnoreCase) = False Then Continue For
                         ' SPEICHERORT is joined to the file name without a separator, so it must
                         ' end with a backslash. For example "C:\Temp\" & "a.pdf" gives
                         ' "C:\Temp\a.pdf".
@@ -174,8 +170,6 @@ Partial Public Class Mail2Disk
                             Continue For
                         End Try
 
-                        Dim flowwerAccessToken As String = FlowwerToken
-
                         Dim FileInfo As New System.IO.FileInfo(Speichername)
                         ' The stream stays open across the awaited POST and is closed in the
                         ' Finally block only after the upload has finished or failed.
@@ -186,7 +180,7 @@ Partial Public Class Mail2Disk
                             ' The API key is sent as a header on the multipart content, not on the
                             ' HttpClient. "transmittedFile" is the form field that carries the
                             ' file.
-                            MultipartFormDataContent.Headers.Add("X-CoreDMS-ApiKey", flowwerAccessToken)
+                            MultipartFormDataContent.Headers.Add("X-CoreDMS-ApiKey", FlowwerToken)
 
                             MultipartFormDataContent.Add(New System.Net.Http.StreamContent(fileStream), "transmittedFile", FileInfo.Name)
                             Dim httpClient = New System.Net.Http.HttpClient
@@ -223,13 +217,10 @@ Partial Public Class Mail2Disk
                                 fileStream.Dispose()
                             End If
                         End Try
-                        ' This counts every attachment that reached this point, whether or not its
-                        ' upload succeeded.
-                        zählerMails = zählerMails + 1
                     Next
                     ' This releases the Attachments COM reference taken above once all attachments
                     ' have been handled.
-                    If Runtime.InteropServices.Marshal.IsComObject(Anhaenge_GesamtAnzahl) Then Runtime.InteropServices.Marshal.ReleaseComObject(Anhaenge_GesamtAnzahl)
+                    If Runtime.InteropServices.Marshal.IsComObject(Anhaenge) Then Runtime.InteropServices.Marshal.ReleaseComObject(Anhaenge)
                     If NACH_SPEICHERN_EMAIL_VERSCHIEBEN = True And EX_NACH_SPEICHERN_EMAIL_VERSCHIEBEN = False Then
                         Try
                             Dim MailFolder As String = NACH_SPEICHERN_EMAIL_VERSCHIEBEN_NACH
