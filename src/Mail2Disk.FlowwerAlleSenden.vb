@@ -61,7 +61,7 @@ Partial Public Class Mail2Disk
             ' Selecting all items makes the loop cover the whole current folder view, not what the
             ' user had selected before.
             explorer.SelectAllItems()
-            olSelectedItems = explorer.Selection 'nur die sichtbaren ausgewällçten e-mails, nicht intern beachten!
+            olSelectedItems = explorer.Selection 'nur die sichtbaren ausgewählten e-mails, nicht intern beachten!
         Catch ex As Exception
             MsgBox("Es ist ein Fehler aufgetreten bei der Outlook Abfrage" & vbNewLine & "Fehler in:  explorer = olApp.Application.ActiveExplorer()" & vbNewLine & "Fehlermeldung: " & ex.ToString, vbCritical, "Fehler bei der Ausführung")
             Exit Sub
@@ -122,62 +122,62 @@ Partial Public Class Mail2Disk
 
                 If IsEmbedded(varAttachment) Then Continue For
 
-                    ' Only PDF attachments are saved and uploaded, whatever NUR_PDF_ANHÄNGE_SPEICHERN
-                    ' says, since flowwer processes PDFs only.
-                    If UCase(varAttachment.FileName).EndsWith(".PDF", StringComparison.OrdinalIgnoreCase) Then
+                ' Only PDF attachments are saved and uploaded, whatever NUR_PDF_ANHÄNGE_SPEICHERN
+                ' says, since flowwer processes PDFs only.
+                If UCase(varAttachment.FileName).EndsWith(".PDF", StringComparison.OrdinalIgnoreCase) Then
 
 
-                        ' The file is written into SPEICHERORT first and then read back from disk
-                        ' for the upload.
-                        Dim Speichername As String = FixFileNameDoppelt(Variablen.SPEICHERORT & FixFileName(varAttachment.FileName))
+                    ' The file is written into SPEICHERORT first and then read back from disk
+                    ' for the upload.
+                    Dim Speichername As String = FixFileNameDoppelt(Variablen.SPEICHERORT & FixFileName(varAttachment.FileName))
+                    Try
+                        varAttachment.SaveAsFile(Speichername)
+                    Catch ex As Exception
+                        Cursor.Current = Cursors.Default
+                        MsgBox("Es ist ein Fehler aufgetreten bei der Outlook Abfrage" & vbNewLine & "Fehler in: currentAttachment.SaveAsFile(Speichername)" & vbNewLine & "Fehlermeldung: " & ex.ToString, vbCritical, "Fehler bei der Ausführung")
+                        ' Nothing to upload: the mail stays where it is.
+                        MessageShowen = True
+                        Continue For
+                    End Try
+
+                    Dim DateiUploadName = New FileInfo(Speichername)
+                    Using fileStream = DateiUploadName.OpenRead
+                        Dim MultipartFormDataContent As New MultipartFormDataContent
+
+                        ' The API key travels as a header on the multipart content itself, so
+                        ' it is sent together with the body.
+                        MultipartFormDataContent.Headers.Add("X-CoreDMS-ApiKey", Variablen.FlowwerToken)
+
+                        ' The part is sent under the field name "transmittedFile" and carries
+                        ' the saved file's name, not the attachment's original name.
+                        MultipartFormDataContent.Add(New StreamContent(fileStream), "transmittedFile", DateiUploadName.Name)
+
+                        Dim httpClient = New HttpClient()
+                        Dim flowwerAdresse$ = "https://" & Variablen.FlowwerInstanz & ".flowwer2.de/api/Public/documents"
+                        Dim httpResponseMessage As HttpResponseMessage
                         Try
-                            varAttachment.SaveAsFile(Speichername)
+                            httpResponseMessage = Await httpClient.PostAsync(flowwerAdresse, MultipartFormDataContent)
+                            ' Only status 200 counts as success. Any other code is shown by
+                            ' its enum name, for example "Unauthorized" for 401, the mail
+                            ' stays where it is, and processing goes on with the next
+                            ' attachment.
+                            If httpResponseMessage.StatusCode = Net.HttpStatusCode.OK Then
+                            Else
+                                Cursor.Current = Cursors.Default
+                                MsgBox("Upload wurde mit Fehler beendet" & vbNewLine & "Fehlernummer: " & httpResponseMessage.StatusCode.ToString(), vbInformation, "Datei Upload nach flowwer2")
+                                ' Restores the wait cursor after the dialog, because the rest
+                                ' of the run continues.
+                                Cursor.Current = Cursors.WaitCursor
+                                MessageShowen = True
+                            End If
                         Catch ex As Exception
                             Cursor.Current = Cursors.Default
-                            MsgBox("Es ist ein Fehler aufgetreten bei der Outlook Abfrage" & vbNewLine & "Fehler in: currentAttachment.SaveAsFile(Speichername)" & vbNewLine & "Fehlermeldung: " & ex.ToString, vbCritical, "Fehler bei der Ausführung")
-                            ' Nothing to upload: the mail stays where it is.
+                            MsgBox("Es ist ein Fehler aufgetreten bei der Outlook Abfrage" & vbNewLine & "Fehler in: httpResponseMessage As HttpResponseMessage = Await httpClient.PostAsync(flowwerAdresse, MultipartFormDataContent)" & vbNewLine & "Fehlermeldung: " & ex.ToString, vbCritical, "Fehler bei der Ausführung")
                             MessageShowen = True
-                            Continue For
                         End Try
 
-                        Dim DateiUploadName = New FileInfo(Speichername)
-                        Using fileStream = DateiUploadName.OpenRead
-                            Dim MultipartFormDataContent As New MultipartFormDataContent
-
-                            ' The API key travels as a header on the multipart content itself, so
-                            ' it is sent together with the body.
-                            MultipartFormDataContent.Headers.Add("X-CoreDMS-ApiKey", Variablen.FlowwerToken)
-
-                            ' The part is sent under the field name "transmittedFile" and carries
-                            ' the saved file's name, not the attachment's original name.
-                            MultipartFormDataContent.Add(New StreamContent(fileStream), "transmittedFile", DateiUploadName.Name)
-
-                            Dim httpClient = New HttpClient()
-                            Dim flowwerAdresse$ = "https://" & Variablen.FlowwerInstanz & ".flowwer2.de/api/Public/documents"
-                            Dim httpResponseMessage As HttpResponseMessage
-                            Try
-                                httpResponseMessage = Await httpClient.PostAsync(flowwerAdresse, MultipartFormDataContent)
-                                ' Only status 200 counts as success. Any other code is shown by
-                                ' its enum name, for example "Unauthorized" for 401, the mail
-                                ' stays where it is, and processing goes on with the next
-                                ' attachment.
-                                If httpResponseMessage.StatusCode = Net.HttpStatusCode.OK Then
-                                Else
-                                    Cursor.Current = Cursors.Default
-                                    MsgBox("Upload wurde mit Fehler beendet" & vbNewLine & "Fehlernummer: " & httpResponseMessage.StatusCode.ToString(), vbInformation, "Datei Upload nach flowwer2")
-                                    ' Restores the wait cursor after the dialog, because the rest
-                                    ' of the run continues.
-                                    Cursor.Current = Cursors.WaitCursor
-                                    MessageShowen = True
-                                End If
-                            Catch ex As Exception
-                                Cursor.Current = Cursors.Default
-                                MsgBox("Es ist ein Fehler aufgetreten bei der Outlook Abfrage" & vbNewLine & "Fehler in: httpResponseMessage As HttpResponseMessage = Await httpClient.PostAsync(flowwerAdresse, MultipartFormDataContent)" & vbNewLine & "Fehlermeldung: " & ex.ToString, vbCritical, "Fehler bei der Ausführung")
-                                MessageShowen = True
-                            End Try
-
-                        End Using
-                    End If
+                    End Using
+                End If
 
             Next j
 
