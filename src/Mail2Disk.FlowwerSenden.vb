@@ -126,7 +126,7 @@ Partial Public Class Mail2Disk
                         MsgBox("Die selektierte E-Mail verfügt über keinen PDF-Anhang oder ist nicht vom Type 'Mail' und kann nicht verarbeitet werden." & vbCrLf & "Diese E-Mail kann nicht ohne Anhang an den Flowwer gesendet werden. Flowwer kann nur PDF Anhänge verarbeiten.", MsgBoxStyle.Information, "E-Mail ohne PDF-Anhang.")
                         Exit Sub
                     End Try
-                    If selectedItem.Attachments.Count < 1 Then
+                    If Anhaenge.Count < 1 Then
                         MsgBox("Die selektierte E-Mail verfügt über keinen Anhang." & vbCrLf & "Diese E-Mail kann nicht ohne Anhang an den Flowwer gesendet werden.", MsgBoxStyle.Information, "E-Mail ohne Anhang.")
                         Exit Sub
                     End If
